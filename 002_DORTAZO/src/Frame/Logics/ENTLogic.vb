@@ -1,0 +1,7 @@
+Namespace Frame.Logics
+    Public Class ENTLogic
+        Inherits MAINLogic
+
+
+    End Class
+End Namespace
