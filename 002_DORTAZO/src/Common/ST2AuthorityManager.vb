@@ -62,7 +62,7 @@ Namespace Common
 				Dim cmd As ST2Command = DB.CreateCommand(strSQL)
 				' If the query throws, the error is only logged and "" is returned.
 				strClassField = DB.ExecuteScalar(cmd)
-			Catch ex As Exception
+			Catch ex As System.Exception
 				ST2ErrorManager.WriteLog(ex)
 			Finally
 				' Closed in Finally so the connection is released even when the query fails.
@@ -122,7 +122,7 @@ Namespace Common
 					drReturn = ST2DBUtil.CopyDataRow(dt.Rows(0))
 				End If
 
-			Catch ex As Exception
+			Catch ex As System.Exception
 				ST2ErrorManager.WriteLog(ex)
 			Finally
 				DB.CnClose()

@@ -15,6 +15,8 @@ Namespace Common
         System           'システムテーブルである
         ST2App              'ST2処理モジュールが使用するテーブルである
         DSApp               '地区ごとに異なるテーブル 2004-12-11
+        Master              'マスタテーブルである
+        Slip                '伝票テーブルである
 #End Region
 
     End Enum

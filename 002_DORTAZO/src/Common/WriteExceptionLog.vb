@@ -38,7 +38,7 @@ Namespace Common
             Return ErrMessage
         End Function
 
-        Public Shared Sub WriteLog(ByVal e As Exception, ByVal Mode As Short)
+        Public Shared Sub WriteLog(ByVal e As System.Exception, ByVal Mode As Short)
 
             OutMode = Mode
             ' The True argument opens the file for appending, so every call adds to one file at

@@ -61,7 +61,7 @@ Namespace Reports
             Catch ex As System.IO.IOException
                 'IO Exceptionの場合、エラーメッセージを出してかえる
                 MessageBox.Show("出力対象のファイルは現在開かれています。" & ControlChars.CrLf & "ファイルを閉じてから再出力をしてください。")
-            Catch ex As Exception
+            Catch ex As System.Exception
                 Throw ex
             End Try
         End Sub

@@ -218,7 +218,7 @@ Namespace Common.App
                 ST2DBUtil.CreateDataTable(db, dset, tableName, strSql.ToString)
 
 
-            Catch exp As Exception
+            Catch exp As System.Exception
                 'ログ書き込み
                 ST2ErrorManager.WriteLog(exp)
                 Call ST2Message2.Show("SYS012", "", ST2ErrorManager.GetErrorInfo(exp))

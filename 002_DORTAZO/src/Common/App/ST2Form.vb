@@ -111,7 +111,7 @@ Namespace Common.App
                             ' field's value.
                             txt.Select(0, txt.Text.Length)
                         End If
-                    Catch exp As Exception
+                    Catch exp As System.Exception
                         'ログ書き込み
                         ST2ErrorManager.WriteLog(exp)
 
@@ -160,7 +160,7 @@ Namespace Common.App
 
                                 'ウィンドウに適用
                                 CType(frmForm, Control).Text = labelText
-                            Catch ex As Exception
+                            Catch ex As System.Exception
                                 System.Diagnostics.Debug.WriteLine("フォームタイトルの指定が不正:name[" & name & "]")
                             End Try
 
@@ -176,7 +176,7 @@ Namespace Common.App
                                 'ウィンドウ内のコントロールに適用
                                 ctl = CType(CallByName(frmForm, name, CallType.Get), Control)
                                 ctl.Text = labelText
-                            Catch ex As Exception
+                            Catch ex As System.Exception
                                 System.Diagnostics.Debug.WriteLine("Xmlの指定が不正orフォームにコントロールがないorコントロールのModifiersがPublicでない:name[" & name & "]")
                             End Try
 
@@ -186,7 +186,7 @@ Namespace Common.App
 
                     End Select
                 Next
-            Catch ex As Exception
+            Catch ex As System.Exception
                 ' Malformed XML stops the loop. Items already applied stay applied.
                 System.Diagnostics.Debug.WriteLine("画面項目名指定のXMLファイルが不正:[" & strFileName & "]")
 
@@ -258,7 +258,7 @@ Namespace Common.App
                 SetFormPropertys(Me)
 
 
-            Catch exp As Exception
+            Catch exp As System.Exception
                 'ログ書き込み
                 ST2ErrorManager.WriteLog(exp)
 

@@ -129,7 +129,7 @@ Namespace Common.Util
                                                 CInt(sdt.Substring(4, 2)), _
                                                 CInt(sdt.Substring(6, 2)))
                 End If
-            Catch ex As Exception
+            Catch ex As System.Exception
 
             End Try
 
@@ -289,7 +289,7 @@ Namespace Common.Util
             ' Both branches take the first four characters, so only input shorter than four
             ' characters raises an error.
             If iDate.Length < 4 Then
-                Throw New Exception("年を取得出来ませんでした")
+                Throw New System.Exception("年を取得出来ませんでした")
             Else
                 If IsDate(iDate) Then
                     '"/"有りの場合
@@ -379,7 +379,7 @@ Namespace Common.Util
             ' Only months above 12 are rejected. December rolls the year ("200712" gives
             ' "200801"); other months add 1 to the number yyyymm ("200703" gives "200704").
             If CDbl(iDate.Substring(4, 2)) > 12 Then
-                Throw New Exception("日付ではありません")
+                Throw New System.Exception("日付ではありません")
             Else
                 If CDbl(iDate.Substring(4, 2)) = 12 Then
                     iDate = CStr(CInt(iDate.Substring(0, 4)) + 1) & "01"
@@ -619,7 +619,7 @@ Namespace Common.Util
                 dtDate = New DateTime(iYear, iMonth, iDay)
                 sJapaneseDate = dtDate.ToString(WarekiFormat, culture)
                 Return sJapaneseDate
-            Catch ex As Exception
+            Catch ex As System.Exception
                 MessageBox.Show(ex.Message)
                 Throw ex
             End Try
@@ -646,7 +646,7 @@ Namespace Common.Util
                 sJapaneseDate = GetJapaneseEraName(iEra) & Format(iYear, "00") & "年" & Format(iMonth, "00") & "月" & Format(iDay, "00") & "日"
                 dtDate = DateTime.ParseExact(sJapaneseDate, WarekiFormat, culture)
                 Return Format(dtDate, SeirekiFormat)
-            Catch ex As Exception
+            Catch ex As System.Exception
                 MessageBox.Show(ex.Message)
                 Throw ex
             End Try
@@ -664,7 +664,7 @@ Namespace Common.Util
                 Dim sJapaneseDate As String = GetJapaneseDate(CInt(sDate.Substring(0, 4)), CInt(sDate.Substring(4, 2)), CInt(sDate.Substring(6, 2)))
                 ' The era name is the first two characters of the formatted date.
                 Return sJapaneseDate.Substring(0, 2)
-            Catch ex As Exception
+            Catch ex As System.Exception
                 Throw ex
             End Try
         End Function
@@ -681,7 +681,7 @@ Namespace Common.Util
                 Dim sJapaneseDate As String = GetJapaneseDate(CInt(sDate.Substring(0, 4)), CInt(sDate.Substring(4, 2)), CInt(sDate.Substring(6, 2)))
                 ' The era name is mapped back to the enum through the name table.
                 Return CType(GetJapaneseEra(sJapaneseDate.Substring(0, 2)), ST2JapaneseEra)
-            Catch ex As Exception
+            Catch ex As System.Exception
                 Throw ex
             End Try
         End Function
@@ -697,7 +697,7 @@ Namespace Common.Util
             Try
                 Dim sJapaneseDate As String = GetJapaneseDate(CInt(sDate.Substring(0, 4)), CInt(sDate.Substring(4, 2)), CInt(sDate.Substring(6, 2)))
                 Return sJapaneseDate.Substring(2, 2)
-            Catch ex As Exception
+            Catch ex As System.Exception
                 Throw ex
             End Try
         End Function
@@ -713,7 +713,7 @@ Namespace Common.Util
             Try
                 Dim sJapaneseDate As String = GetJapaneseDate(CInt(sDate.Substring(0, 4)), CInt(sDate.Substring(4, 2)), CInt(sDate.Substring(6, 2)))
                 Return sJapaneseDate.Substring(5, 2)
-            Catch ex As Exception
+            Catch ex As System.Exception
                 Throw ex
             End Try
         End Function
@@ -729,7 +729,7 @@ Namespace Common.Util
             Try
                 Dim sJapaneseDate As String = GetJapaneseDate(CInt(sDate.Substring(0, 4)), CInt(sDate.Substring(4, 2)), CInt(sDate.Substring(6, 2)))
                 Return sJapaneseDate.Substring(8, 2)
-            Catch ex As Exception
+            Catch ex As System.Exception
                 Throw ex
             End Try
         End Function
@@ -749,7 +749,7 @@ Namespace Common.Util
                 ' "2007".
                 sGregorianDate = CStr(GetGregorianDate(iEra, CInt(sDate.Substring(0, 2)), CInt(sDate.Substring(2, 2)), CInt(sDate.Substring(4, 2))))
                 Return sGregorianDate.Substring(0, 4)
-            Catch ex As Exception
+            Catch ex As System.Exception
                 Throw ex
             End Try
         End Function
@@ -767,7 +767,7 @@ Namespace Common.Util
             Try
                 sGregorianDate = CStr(GetGregorianDate(iEra, CInt(sDate.Substring(0, 2)), CInt(sDate.Substring(2, 2)), CInt(sDate.Substring(4, 2))))
                 Return sGregorianDate.Substring(5, 2)
-            Catch ex As Exception
+            Catch ex As System.Exception
                 Throw ex
             End Try
         End Function
@@ -785,7 +785,7 @@ Namespace Common.Util
             Try
                 sGregorianDate = CStr(GetGregorianDate(iEra, CInt(sDate.Substring(0, 2)), CInt(sDate.Substring(2, 2)), CInt(sDate.Substring(4, 2))))
                 Return sGregorianDate.Substring(8, 2)
-            Catch ex As Exception
+            Catch ex As System.Exception
                 Throw ex
             End Try
         End Function

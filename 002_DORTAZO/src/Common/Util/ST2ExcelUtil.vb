@@ -171,7 +171,7 @@ Public Class ST2ExcelUtil
 					mXlsDataColumns.DataSource = value
 				End If
 
-			Catch ex As Exception
+			Catch ex As System.Exception
 				ExcelError(Not IsNothing(mExcel), ex.Message)
 			End Try
 		End Set
@@ -324,7 +324,7 @@ Public Class ST2ExcelUtil
 			mBook = mExcel.Workbooks.Add()
 			mExcel.DisplayAlerts = True
 			RaiseEvent OnAfterXlsOpen(Me)
-		Catch ex As Exception
+		Catch ex As System.Exception
 			ExcelError(Not IsNothing(mExcel), "MS-Excelを起動できませんでした。" & vbCrLf & "MS-Excelのインストールを確認してください。")
 		End Try
 		aOpenOK = True
@@ -476,7 +476,7 @@ Public Class ST2ExcelUtil
 					' the DataColumn.
 					Try
 						dtc = aDt.Columns(Grid.Splits(Grid.SplitIndex).DisplayColumns(aCol).DataColumn.DataField)
-					Catch ex As Exception
+					Catch ex As System.Exception
 						dtc = Nothing
 					End Try
 					If IsMargeToGridHeader Then
@@ -516,7 +516,7 @@ Public Class ST2ExcelUtil
 				Next
 			Next
 
-		Catch ex As Exception
+		Catch ex As System.Exception
 			Throw ex
 		End Try
 	End Sub
@@ -557,7 +557,7 @@ Public Class ST2ExcelUtil
 				Next
 			Next
 
-		Catch ex As Exception
+		Catch ex As System.Exception
 			Throw ex
 		End Try
 	End Sub
@@ -596,7 +596,7 @@ Public Class ST2ExcelUtil
 				Next
 			Next
 
-		Catch ex As Exception
+		Catch ex As System.Exception
 			Throw ex
 		End Try
 	End Sub
@@ -637,7 +637,7 @@ Public Class ST2ExcelUtil
 				Next
 			Next
 
-		Catch ex As Exception
+		Catch ex As System.Exception
 			Throw ex
 		End Try
 	End Sub
@@ -666,7 +666,7 @@ Public Class ST2ExcelUtil
 			If mCancel Then Exit Function
 
 			aRet = True
-		Catch ex As Exception
+		Catch ex As System.Exception
 			ExcelError(Not IsNothing(mExcel), ex.Message)
 		End Try
 		Return aRet
@@ -716,7 +716,7 @@ Public Class ST2ExcelUtil
 			If mOldClpBrdVal IsNot Nothing Then
 				Try
 					Clipboard.SetDataObject(mOldClpBrdVal)
-				Catch ex As Exception
+				Catch ex As System.Exception
 					'無視しても実害なし。知らせる必要もない。
 				End Try
 			Else
@@ -732,7 +732,7 @@ Public Class ST2ExcelUtil
 
 			RaiseEvent OnAfterExecute(Me, mExcel)
 			aRet = True
-		Catch ex As Exception
+		Catch ex As System.Exception
 			ExcelError(Not IsNothing(mExcel), ex.Message)
 		End Try
 		Return aRet
@@ -795,7 +795,7 @@ Public Class ST2ExcelUtil
 
 			Clipboard.SetDataObject(aBuf, False)
 			aRet = True
-		Catch ex As Exception
+		Catch ex As System.Exception
 			Throw ex
 		End Try
 		Return aRet
@@ -822,7 +822,7 @@ Public Class ST2ExcelUtil
 			' This gives an A1-style address running from sRow to sRow + rCount, so rCount is one
 			' less than the number of rows covered.
 			Return String.Format("{0}{1}:{2}{3}", S1, sRow, S2, sRow + rCount)
-		Catch ex As Exception
+		Catch ex As System.Exception
 			Throw ex
 		End Try
 	End Function

@@ -82,9 +82,9 @@ Namespace Common.Util
                         mDataSourceTDBG = CType(Value, C1.Win.C1TrueDBGrid.C1TrueDBGrid)
                     Else
 
-                        Throw New Exception("対象の引数の型が存在しません")
+                        Throw New System.Exception("対象の引数の型が存在しません")
                     End If
-                Catch ex As Exception
+                Catch ex As System.Exception
                     ' Errors are shown to the user and not rethrown.
                     MessageBox.Show(ex.Message, ex.Source, MessageBoxButtons.OK, MessageBoxIcon.Error)
 

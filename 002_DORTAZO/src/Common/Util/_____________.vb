@@ -286,7 +286,7 @@ Namespace Common.Util
 					NumAmt = NumAmt.Substring(intPoint + 1)
 					intNeg = NumAmt.Length
 				End If
-			Catch ex As Exception
+			Catch ex As System.Exception
 				ST2Message2.Show(ex.Message, "16", "")
 				Return False
 			End Try

@@ -224,7 +224,7 @@ Public Class MAINForm
             End If
 
             bIsSucc = True
-        Catch oExcept As Exception
+        Catch oExcept As System.Exception
         End Try
 
         ' メソッドの結果を返却する。
@@ -527,7 +527,7 @@ Public Class MAINForm
             ' 出力処理を実行する。
             OutPutData()
 
-        Catch oExcept As Exception
+        Catch oExcept As System.Exception
             Throw oExcept
         Finally
             ' 待機メッセージが表示されている場合は閉じる
@@ -1169,6 +1169,68 @@ Public Class MAINForm
     ''' 	2005/06/23	Created
     ''' </history>
     ''' -----------------------------------------------------------------------------
+    ''' <summary>
+    ''' ボタン名に対応するコマンドを実行する。（チェック、前処理、処理、後処理の順）
+    ''' </summary>
+    ''' <param name="strName">ボタン名</param>
+    Private Sub ExecuteProcess(ByVal strName As String)
+        ' PFキーからの呼び出しでも、ボタンが使用不可なら何もしない
+        Dim ctlButtons() As Control = Me.Controls.Find(strName, True)
+        If ctlButtons.Length = 0 OrElse Not ctlButtons(0).Enabled Then Exit Sub
+
+        Select Case strName
+            Case "BT_EXECUTE"
+                If Not CheckExecute() Then Exit Sub
+                BeforExecute()
+                FrmLg.Execute()
+                AfterExecute()
+            Case "BT_DELETE"
+                If Not CheckDelete() Then Exit Sub
+                BeforDelete()
+                FrmLg.Delete()
+                AfterDelete()
+            Case "BT_CLEAR"
+                If Not CheckFormClear() Then Exit Sub
+                BeforeFormClear()
+                FormClear()
+                AfterFormClear()
+            Case "BT_SERCH"
+                If Not CheckShowDialogWindow() Then Exit Sub
+                BeforeShowDialogWindow()
+                ShowDialogWindow()
+                AfterShowDialogWindow()
+            Case "BT_LIST"
+                If Not CheckShowListData() Then Exit Sub
+                BeforeShowListData()
+                ShowListData()
+                AfterShowListData()
+            Case "BT_OUTPUT"
+                If Not CheckOutPutData() Then Exit Sub
+                BeforeOutPutData()
+                InitOutPutDataParam("出力中です。しばらくお待ちください。", Me)
+                OutPutDataProc()
+                AfterOutPutData()
+            Case "BT_TOEXCEL"
+                If Not CheckToExcel() Then Exit Sub
+                BeforeToExcel()
+                ToExcel()
+                AfterToExcel()
+            Case "BT_PRINTSET"
+                PD_PrinterSetting.ShowDialog()
+            Case "BT_HARDCOPY"
+                PrintScreen()
+            Case "BT_END"
+                Me.Close()
+        End Select
+    End Sub
+
+    Private Sub MAINForm_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+        ' 終了確認のメッセージを表示し、キャンセルされた場合は閉じない
+        If bFormCloseMessage AndAlso ST2Message2.Show("SYS001") = DialogResult.Cancel Then
+            e.Cancel = True
+        End If
+    End Sub
+
     Private Sub CommonButton_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles BT_EXECUTE.MouseHover, BT_DELETE.MouseHover, BT_CLEAR.MouseHover, BT_SERCH.MouseHover, BT_LIST.MouseHover, BT_OUTPUT.MouseHover, BT_PRINTSET.MouseHover, BT_END.MouseHover
         ' 呼び出し元の特定
         Dim button As Windows.Forms.Button = CType(sender, Windows.Forms.Button)
@@ -1209,7 +1271,7 @@ Public Class MAINForm
                 bRes = Me.InitializeWriteMode()
             End If
 
-        Catch oExcept As Exception
+        Catch oExcept As System.Exception
         Finally
             If Not bRes Then
                 Me.Close()
@@ -1297,7 +1359,7 @@ Public Class MAINForm
                 End Select
             End If
 
-        Catch oExcept As Exception
+        Catch oExcept As System.Exception
             ' Setup errors are logged and reported as SYS012, but the form stays open.
             ST2ErrorManager.WriteLog(oExcept)
             ST2Message2.Show("SYS012", "", ST2ErrorManager.GetErrorInfo(oExcept))
@@ -1376,7 +1438,7 @@ Public Class MAINForm
             If Not IsNothing(oCScreen.GetFormImage()) Then
                 e.Graphics.DrawImage(oCScreen.GetFormImage(), 0, 0) '描画先とその位置
             End If
-        Catch oExcept As Exception
+        Catch oExcept As System.Exception
             ' 処理は行わない
         Finally
             'Bitmapを内容をリセットする

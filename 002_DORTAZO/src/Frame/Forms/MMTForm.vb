@@ -110,7 +110,7 @@ Namespace Frame.Forms
                 ' Each call adds both handlers again, so calling this twice on one grid runs them
                 ' twice per event.
                 AddHandler grid.FetchCellStyle, AddressOf Me.Grid_FetchCellStyle
-            Catch ex As Exception
+            Catch ex As System.Exception
                 ST2ErrorManager.WriteLog(ex)
                 Throw (ex)
             Finally
@@ -215,7 +215,7 @@ Namespace Frame.Forms
                 If drsData.Length <= 0 Then Exit Try
                 tdRow = drsData(0)
 
-            Catch ex As Exception
+            Catch ex As System.Exception
                 ST2ErrorManager.WriteLog(ex)
                 Throw (ex)
             Finally

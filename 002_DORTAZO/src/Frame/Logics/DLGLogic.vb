@@ -484,7 +484,7 @@ Namespace Frame.Logics
                 ' control do not change it. A Nothing control makes this read fail. The error is
                 ' only shown in a message box and the item is still created.
                 Data = moControl.Text
-            Catch x As Exception
+            Catch x As System.Exception
                 MsgBox(x.Message)
             End Try
 
@@ -1284,7 +1284,7 @@ Namespace Frame.Logics
                 dtAdp = DB.CreateDataAdapter(sql)
                 DB.Fill(DSet, tableName, dtAdp)
                 dtAdp = Nothing
-            Catch ex As Exception
+            Catch ex As System.Exception
                 'EventLog書き込みログエラー出力
                 ST2ErrorManager.WriteLog(ex)
                 ST2Message2.Show("SYS012", "", ST2ErrorManager.GetErrorInfo(ex))

@@ -317,7 +317,7 @@ Namespace Frame.Logics
         End Function
 
         Private Function InitializeDataAdapter(ByVal sSQL As String) As Boolean
-            Dim ex As Exception
+            Dim ex As System.Exception
 
             Try
                 If daObj IsNot Nothing Then
@@ -333,7 +333,7 @@ Namespace Frame.Logics
         End Function
 
         Private Function InitializeDataset(ByRef da As ST2DataAdapter) As Boolean
-            Dim ex As Exception
+            Dim ex As System.Exception
 
             Try
                 dsObj = Nothing
@@ -559,7 +559,7 @@ Namespace Frame.Logics
                         Try
                             nOrdinalOfRankCol = Dr.GetOrdinal(RANK_COL)
                             PrevRankValue = Dr.GetValue(nOrdinalOfRankCol)
-                        Catch ex As Exception
+                        Catch ex As System.Exception
                             MsgBox(ex.Message, vbCritical)
                             Exit Sub
                         End Try
@@ -569,7 +569,7 @@ Namespace Frame.Logics
                         Try
                             nOrdinalOfRankCol = Dr.GetOrdinal(RANK_COL)
                             NextRankValue = Dr.GetValue(nOrdinalOfRankCol)
-                        Catch ex As Exception
+                        Catch ex As System.Exception
                             MsgBox(ex.Message, vbCritical)
                             Exit Sub
                         End Try
@@ -662,7 +662,7 @@ Namespace Frame.Logics
                 Else
                     CurrentRow = 0
                 End If
-            Catch ex As Exception
+            Catch ex As System.Exception
                 MsgBox(ex.Message)
             Finally
                 If Not DB.Conn Is Nothing Then

@@ -318,7 +318,7 @@ Namespace Frame.Logics
 
                 DB.Fill(DSet, tableName, da) 'Execute
                 da = Nothing
-            Catch eX As Exception
+            Catch eX As System.Exception
                 ST2ErrorManager.WriteLog(eX)
                 ST2Message2.Show("SYS012", , ST2ErrorManager.GetErrorInfo(eX))
             Finally
@@ -732,7 +732,7 @@ Namespace Frame.Logics
                 ' but the call behaves synchronously.
                 th.Join() ' Wait for the thread to complete
 
-            Catch ex As Exception
+            Catch ex As System.Exception
 
                 Throw (ex)
 

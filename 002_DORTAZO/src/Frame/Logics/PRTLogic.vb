@@ -172,7 +172,7 @@ Namespace Frame.Logics
 
                 DB.Fill(DSet, tableName, da) 'Execute
                 da = Nothing
-            Catch eX As Exception
+            Catch eX As System.Exception
                 ST2ErrorManager.WriteLog(eX)
                 ST2Message2.Show("SYS012", , ST2ErrorManager.GetErrorInfo(eX))
             Finally

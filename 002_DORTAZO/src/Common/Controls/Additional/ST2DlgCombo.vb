@@ -44,7 +44,7 @@ Namespace Common.Controls.Additional
                 If mSQLCodeValue Is Nothing Then Return
 
                 If Value >= mSQLCodeValue.Length Then
-                    Throw New Exception("配列の要素数を超えています")
+                    Throw New System.Exception("配列の要素数を超えています")
                 End If
 
                 mDefaultIndex = Value

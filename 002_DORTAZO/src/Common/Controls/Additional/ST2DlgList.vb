@@ -48,7 +48,7 @@ Namespace Common.Controls.Additional
 
                 ' For example, with three entries 0 to 2 are accepted and 3 throws.
                 If Value >= mSQLCodeValue.Length Then
-                    Throw New Exception("配列の要素数を超えています")
+                    Throw New System.Exception("配列の要素数を超えています")
                 End If
 
                 mDefaultIndex = Value

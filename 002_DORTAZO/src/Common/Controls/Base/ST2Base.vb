@@ -286,7 +286,7 @@ Namespace Common.Controls.Base
                     If "".Equals(Me.Text) Then Exit Property
                     ' Commas are removed first, so "1,234.5" becomes 1234.5.
                     ret = CType(Me.Text.Replace(",", ""), Decimal)
-                Catch ex As Exception
+                Catch ex As System.Exception
                     '例外を握りつぶす
                     MsgBox(ex.Message)
                     ' On failure a message box shows the exception text and 0 is returned.
@@ -315,7 +315,7 @@ Namespace Common.Controls.Base
                     ' Text that is numeric but outside Integer range, such as "3,000,000,000",
                     ' fails here. A message box is shown and 0 is returned.
                     ret = CType(Me.Text.Replace(",", ""), Integer)
-                Catch ex As Exception
+                Catch ex As System.Exception
                     '例外を握りつぶす
                     MsgBox(ex.Message)
                     ret = 0
@@ -343,7 +343,7 @@ Namespace Common.Controls.Base
                     ' Same rule as ToInteger with the Long range. Fractional text is rounded to
                     ' the nearest whole number with halves to even, so "2.5" gives 2.
                     ret = CType(Me.Text.Replace(",", ""), Long)
-                Catch ex As Exception
+                Catch ex As System.Exception
                     '例外を握りつぶす
                     MsgBox(ex.Message)
                     ret = 0L

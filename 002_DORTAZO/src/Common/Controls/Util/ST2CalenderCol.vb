@@ -21,6 +21,8 @@ Namespace Common.Controls.Util
         ''' </summary>
         Private mFormatChar As String = "yyyyMMdd"
         Private mSenderGrid As C1.Win.C1TrueDBGrid.C1TrueDBGrid
+        ' カレンダーを表示したグリッド
+        Public ParentGrid As C1.Win.C1TrueDBGrid.C1TrueDBGrid
 
         Private MonthCal As New System.Windows.Forms.MonthCalendar
         Private mCol As C1.Win.C1TrueDBGrid.C1DisplayColumn
@@ -119,7 +121,7 @@ Namespace Common.Controls.Util
                     MonthCal.SelectionStart = DefaultDate
                     MonthCal.SelectionEnd = DefaultDate
 
-                Catch ex As Exception
+                Catch ex As System.Exception
                     MonthCal.SelectionStart = Today
                     MonthCal.SelectionEnd = Today
                 End Try
@@ -128,7 +130,7 @@ Namespace Common.Controls.Util
                 Me.SetMyStyle(True)
                 MonthCal.Visible = True
                 Me.Show()
-            Catch ex As Exception
+            Catch ex As System.Exception
                 MsgBox(ex.Message)
                 CalenderFormClose(False)
 

@@ -112,7 +112,7 @@ Namespace Common.Controls.Util
                     MonthCal.SelectionStart = DefaultDate
                     MonthCal.SelectionEnd = DefaultDate
 
-                Catch ex As Exception
+                Catch ex As System.Exception
 
                     MonthCal.SelectionStart = Today
                     MonthCal.SelectionEnd = Today
@@ -123,7 +123,7 @@ Namespace Common.Controls.Util
 
                 MonthCal.Visible = True
                 Me.Show()
-            Catch ex As Exception
+            Catch ex As System.Exception
                 MsgBox(ex.Message)
                 CalenderFormClose(False)
             End Try

@@ -90,7 +90,7 @@ Namespace Common.Controls.Util
             Set(ByVal Value As System.Windows.Forms.Control)
                 ' The popup needs an owner form. A control not yet placed on a form is rejected
                 ' here, before any field changes.
-                If Value.FindForm Is Nothing Then Throw New Exception("このｺﾝﾄﾛｰﾙはﾌｫｰﾑがないため使用できません")
+                If Value.FindForm Is Nothing Then Throw New System.Exception("このｺﾝﾄﾛｰﾙはﾌｫｰﾑがないため使用できません")
                 mSenderCtrl = Value
                 ' Moving the mouse off the sender closes the popup only when the events are
                 ' linked.

@@ -247,7 +247,7 @@ Namespace Common.Controls.Util
                     ' A text that CDate cannot parse starts the calendar on today.
                     MonthCal.SelectionStart = CDate(DefaultDate)
                     MonthCal.SelectionEnd = CDate(DefaultDate)
-                Catch ex As Exception
+                Catch ex As System.Exception
                     MonthCal.SelectionStart = Today
                     MonthCal.SelectionEnd = Today
                 End Try
@@ -257,7 +257,7 @@ Namespace Common.Controls.Util
                 SetMyStyle(True)
                 MonthCal.Visible = True
                 mFrm.Show()
-            Catch ex As Exception
+            Catch ex As System.Exception
                 'カレンダーがセットされているフォームをカレンダーに関連する
                 'オブジェクトのある状態までにもどしてやる必要あり
                 MsgBox(ex.Message)
@@ -452,7 +452,7 @@ Namespace Common.Controls.Util
                         End If
                     End If
                 End If
-            Catch ex As Exception
+            Catch ex As System.Exception
 
             End Try
         End Sub

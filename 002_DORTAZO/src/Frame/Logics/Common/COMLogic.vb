@@ -322,7 +322,7 @@ Namespace Frame.Logics.Common
                     Return rPrice
                 End If
 
-            Catch ex As Exception
+            Catch ex As System.Exception
                 ' Any failure gives 0. Callers read 0 as "no price-master price" and use the item
                 ' master.
                 rPrice = 0
@@ -364,7 +364,7 @@ Namespace Frame.Logics.Common
                     Return Decimal.Parse(Format(rPrice, "#,###,##0.00"))
                 End If
 
-            Catch ex As Exception
+            Catch ex As System.Exception
                 ' After logging and showing SYS012 the function ends without a Return, so the
                 ' caller gets 0.
                 ST2ErrorManager.WriteLog(ex)
@@ -475,7 +475,7 @@ Namespace Frame.Logics.Common
                 Me.ClearDataTable(dtName)
                 Me.CreateDataTable(sql.ToString, dtName)
 
-            Catch ex As Exception
+            Catch ex As System.Exception
                 Me.ClearDataTable(dtName)
             End Try
 
@@ -513,7 +513,7 @@ Namespace Frame.Logics.Common
                 Me.ClearDataTable(dtTINV)
                 Me.CreateDataTable(sql.ToString, dtTINV)
 
-            Catch ex As Exception
+            Catch ex As System.Exception
                 Me.ClearDataTable(dtTINV)
             End Try
 
@@ -560,7 +560,7 @@ Namespace Frame.Logics.Common
                 Me.ClearDataTable(dtName)
                 Me.CreateDataTable(sql.ToString, dtName)
 
-            Catch ex As Exception
+            Catch ex As System.Exception
                 Me.ClearDataTable(dtName)
             End Try
 
@@ -619,7 +619,7 @@ Namespace Frame.Logics.Common
                 Else
                     Return Decimal.ToInt32(retTax)
                 End If
-            Catch ex As Exception
+            Catch ex As System.Exception
                 ' Any exception gives a tax of 0. This includes OverflowException from
                 ' Decimal.ToInt32 when the rounded amount is beyond the Integer range.
                 Return 0
@@ -662,7 +662,7 @@ Namespace Frame.Logics.Common
                 Else
                     Return Decimal.ToInt32(retTax)
                 End If
-            Catch ex As Exception
+            Catch ex As System.Exception
                 ' Any exception, including Integer overflow in Decimal.ToInt32, gives a tax of 0.
                 Return 0
             End Try
@@ -869,7 +869,7 @@ Namespace Frame.Logics.Common
                 tax = st2cmd.ExecuteScalar
                 If (IsNothing(tax)) Then : tax = 0 : End If
                 Return tax
-            Catch ex As Exception
+            Catch ex As System.Exception
                 ST2ErrorManager.WriteLog(ex)
                 ST2Message2.Show("SYS012", "", ST2ErrorManager.GetErrorInfo(ex))
                 ' Errors are logged and shown, then 0 is returned, so tax calculations yield 0
@@ -918,7 +918,7 @@ Namespace Frame.Logics.Common
 
                 Return procDate & lastDay
 
-            Catch ex As Exception
+            Catch ex As System.Exception
                 ' After logging, the function ends without a Return, so the caller gets Nothing.
                 ST2ErrorManager.WriteLog(ex)
                 ST2Message2.Show("SYS012", "", ST2ErrorManager.GetErrorInfo(ex))
@@ -986,7 +986,7 @@ Namespace Frame.Logics.Common
 
                 retDate = Format(wDate, "yyyyMMdd")
 
-            Catch ex As Exception
+            Catch ex As System.Exception
                 ' Any failure returns Nothing, not an empty string.
                 retDate = Nothing
             End Try

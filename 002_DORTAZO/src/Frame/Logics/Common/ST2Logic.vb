@@ -75,7 +75,7 @@ Namespace Frame.Logics.Common
                 If Not IsNothing(ST2Ds.Tables.Item(tableName)) Then
                     ST2Ds.Tables.Item(tableName).Clear()
                 End If
-            Catch ex As Exception
+            Catch ex As System.Exception
                 'EventLog書き込みログエラー出力
                 ST2ErrorManager.WriteLog(ex)
                 ST2Message2.Show("SYS012", "", ST2ErrorManager.GetErrorInfo(ex))
@@ -103,7 +103,7 @@ Namespace Frame.Logics.Common
                 adp = ST2Db.CreateDataAdapter(sql)
                 ST2Db.Fill(ST2Ds, tableName, adp)
                 adp = Nothing
-            Catch ex As Exception
+            Catch ex As System.Exception
                 'EventLog書き込みログエラー出力
                 ST2ErrorManager.WriteLog(ex)
                 ST2Message2.Show("SYS012", "", ST2ErrorManager.GetErrorInfo(ex))

@@ -1,0 +1,29 @@
+Imports DORTAZO.Common.Util
+
+' D18: date and Shift_JIS string utilities
+Public Class UtilTests
+
+    <Fact>
+    Public Sub DateSlashesAreAddedAndRemoved()
+        Assert.Equal("2007/03/31", ST2DateUtil.ConvDateStringToWithSlash("20070331"))
+        Assert.Equal("20070331", ST2DateUtil.ConvDateStringToRemoveSlash("2007/03/31"))
+        Assert.Equal("", ST2DateUtil.ConvDateStringToWithSlash("2007033"))
+    End Sub
+
+    <Fact>
+    Public Sub DateArithmeticCrossesMonthAndYearEnds()
+        Dim util As New ST2DateUtil
+        Assert.Equal("20080229", util.ChangeMonth("20080131", 1))
+        Assert.Equal("20080101", util.ChangeDay("20071231", 1))
+        Assert.Equal("20090228", util.ChangeYear("20080229", 1))
+    End Sub
+
+    <Fact>
+    Public Sub ShiftJisCountsDoubleByteCharactersTwice()
+        Assert.Equal(3, ST2StringUtil.GetByte("Aあ"))
+        Assert.Equal(New String() {"あい", "う"}, ST2StringUtil.GetSplitByteString("あいう", 4))
+        Assert.True(ST2StringUtil.IsSingleByteString("ABC"))
+        Assert.False(ST2StringUtil.IsSingleByteString("Aあ"))
+    End Sub
+
+End Class
