@@ -39,9 +39,9 @@ Namespace Database
 #Region "DB接続処理　接続設定"
 
         Public Sub New()
-            ' The type is always OLEDB here and the connection string comes from system info.
+            ' The type and the connection string come from system info.
             ' DBForLock instances are built the same way.
-            SetDBEnv(DBType.OLEDB, CStr(ST2App.GetSystemInfo().GetConnectString()))
+            SetDBEnv(ST2App.GetSystemInfo().GetConnectDBType(), CStr(ST2App.GetSystemInfo().GetConnectString()))
         End Sub
 
         ''' <summary>

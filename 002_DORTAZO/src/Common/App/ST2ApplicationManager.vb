@@ -13,6 +13,7 @@ Namespace Common.App
         Protected strConTNSName As String
         Protected strConUser As String
         Protected strConPass As String
+        Protected eConDBType As DBType = DBType.OLEDB
         Protected strLoginId As String
         Protected strEnvironmentFilePath As String
         Protected strErrLogFilePath As String
@@ -110,6 +111,10 @@ Namespace Common.App
             Return Me.strConPass
         End Function
 
+        Public Function GetConnectDBType() As DBType
+            Return Me.eConDBType
+        End Function
+
         Public Function GetConnectTNSName() As String
             Return Me.strConTNSName
         End Function
@@ -120,6 +125,10 @@ Namespace Common.App
         ''' </summary>
         Public Function GetConnectString()
             Dim RetStr As String = ""
+
+            If Me.eConDBType = DBType.ODBC Then
+                Return "DSN=" & Me.GetConnectTNSName() & ";UID=" & Me.GetConnectUser() & ";PWD=" & Me.GetConnectUserPassword()
+            End If
 
             RetStr = "Provider=MSDAORA;Data Source=" & Me.GetConnectTNSName() & _
                 ";User ID=" & Me.GetConnectUser() & _

@@ -1,0 +1,66 @@
+Imports System.IO
+Imports System.Reflection
+Imports DORTAZO.Common.App
+Imports DORTAZO.Database
+
+''' <summary>
+''' Starts the example application's environment once (its settings, the database stand-in),
+''' answers modal boxes, and runs SQL for the tests' own rows.
+''' </summary>
+Public Class TestEnv
+    Inherits ST2App
+
+    Public Shared ReadOnly Root As String = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(TestEnv).Assembly.Location), "..", "..", "..", ".."))
+
+    Public Shared Sub Init()
+        If GetSystemInfo() Is Nothing Then Example.ExampleApp.Start(Path.Combine(Root, "002_DORTAZO", "example", "settings.xml"))
+    End Sub
+
+    Public Shared Sub SetSystemInfo(ByVal info As ST2SystemInfo)
+        m_siSystemInfo = info
+    End Sub
+
+    Public Shared Function Sql(ByVal ParamArray statements() As String) As Object
+        Init()
+        Dim db As New ST2DBAccess
+        Dim result As Object = Nothing
+        db.CnOpen()
+        Try
+            For Each s As String In statements
+                result = db.ExecuteScalar(db.CreateCommand(s))
+            Next
+        Finally
+            db.CnClose()
+        End Try
+        Return result
+    End Function
+
+    ''' <summary>Answers each modal box that opens while it lives, and keeps the boxes' texts.</summary>
+    Public Class ModalAnswer
+        Implements IDisposable
+        Public ReadOnly Texts As New List(Of String)
+        Private ReadOnly mAnswer As DialogResult
+        Private WithEvents mTimer As New Timer With {.Interval = 50}
+
+        Public Sub New(ByVal answer As DialogResult)
+            mAnswer = answer
+            mTimer.Start()
+        End Sub
+
+        Private Sub mTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles mTimer.Tick
+            For Each frm As Form In Application.OpenForms.Cast(Of Form).ToList()
+                If frm.Modal Then
+                    Dim fld As FieldInfo = frm.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+                    Texts.Add(If(fld Is Nothing, frm.Text, CStr(fld.GetValue(frm))))
+                    frm.DialogResult = mAnswer
+                End If
+            Next
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            mTimer.Stop()
+            mTimer.Dispose()
+        End Sub
+    End Class
+
+End Class
