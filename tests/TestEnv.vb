@@ -48,7 +48,7 @@ Public Class TestEnv
         End Sub
 
         Private Sub mTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles mTimer.Tick
-            For Each frm As Form In Application.OpenForms.Cast(Of Form).ToList()
+            For Each frm As Form In Application.OpenForms.Cast(Of Form).ToArray()
                 If frm.Modal Then
                     Dim fld As FieldInfo = frm.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
                     Texts.Add(If(fld Is Nothing, frm.Text, CStr(fld.GetValue(frm))))
@@ -58,7 +58,6 @@ Public Class TestEnv
         End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose
-            mTimer.Stop()
             mTimer.Dispose()
         End Sub
     End Class
