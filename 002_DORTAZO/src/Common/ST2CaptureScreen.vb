@@ -65,15 +65,9 @@ Namespace Common
                 ' initial pixels.
                 MemoryImg = New System.Drawing.Bitmap(formsize.Width, formsize.Height, gformcomponent)
                 gformmemory = System.Drawing.Graphics.FromImage(MemoryImg)
-                ' While an HDC is held, its Graphics must not be drawn on. Both handles are
-                ' released right after the single copy.
-                hdcoriginal = gformcomponent.GetHdc
-                hdcmemory = gformmemory.GetHdc
-                ' Copies the client rectangle from the form's origin (0,0) to the bitmap's origin
-                ' (0,0).
-                BitBlt(hdcmemory, 0, 0, frm.ClientSize.Width, frm.ClientSize.Height, hdcoriginal, 0, 0, &HCC0020)
-                gformcomponent.ReleaseHdc(hdcoriginal)
-                gformmemory.ReleaseHdc(hdcmemory)
+                ' Copies the client rectangle from the form's origin (0,0) on screen to the
+                ' bitmap's origin (0,0).
+                gformmemory.CopyFromScreen(frm.PointToScreen(System.Drawing.Point.Empty), System.Drawing.Point.Empty, frm.ClientSize)
 
             Catch ex As System.Exception
                 ' Failures are logged and shown as SYS012 rather than thrown. MemoryImg may then
