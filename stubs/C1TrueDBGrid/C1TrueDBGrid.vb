@@ -421,9 +421,9 @@ Namespace C1.Win.C1TrueDBGrid
             If e.RowIndex < 0 OrElse e.ColumnIndex < 0 Then Exit Sub
             Dim dcol As C1DisplayColumn = View.Columns(e.ColumnIndex).Tag
             Dim col As C1DataColumn = dcol.DataColumn
-            If col.ValueItems.Presentation <> PresentationEnum.ComboBox AndAlso col.ValueItems.Translate Then
+            If col.ValueItems.Translate Then
                 e.Value = col.ValueItems.TranslateValue(e.Value)
-                e.FormattingApplied = False
+                e.FormattingApplied = True
             End If
             If dcol.FetchStyle Then
                 Dim args As New FetchCellStyleEventArgs With {.Col = Columns.IndexOf(col), .Row = e.RowIndex}

@@ -74,7 +74,7 @@ Namespace Common.Controls.Util
 
         Public Overrides Property Text() As String
             Get
-
+                Return ""
             End Get
             Set(ByVal Value As String)
 
