@@ -281,7 +281,7 @@ Namespace Frame.Logics
                 Case FindOperandType.RightThan : sJointStr = FieldName & " > " & strWork
                 ' The null tests ignore Data and the quoting worked out above.
                 Case FindOperandType.IsNull : sJointStr = FieldName & " Is Null "
-                Case FindOperandType.NotIsNull : sJointStr = FieldName & " Not Is Null "
+                Case FindOperandType.NotIsNull : sJointStr = FieldName & " Is Not Null "
             End Select
             ' Each condition is wrapped in parentheses, so the joint added after it links whole
             ' conditions.
@@ -693,7 +693,7 @@ Namespace Frame.Logics
         ''' </remarks> 
         ''' <history> 
         ''' </history>
-        Public ReadOnly Property Fields(ByVal Index As Integer) As FindItem
+        Default Public ReadOnly Property Fields(ByVal Index As Integer) As FindItem
             Get
                 Return (CType(Items(Index), FindItem))
             End Get
@@ -706,7 +706,7 @@ Namespace Frame.Logics
         ''' </remarks> 
         ''' <history> 
         ''' </history>
-        Public ReadOnly Property Fields(ByVal FieldName As String) As FindItem
+        Default Public ReadOnly Property Fields(ByVal FieldName As String) As FindItem
             Get
                 ' Returns Nothing when no item has that FieldName, and the first match when
                 ' several do.
@@ -780,6 +780,12 @@ Namespace Frame.Logics
         ''' </remarks> 
         ''' <history> 
         ''' </history>
+        Public ReadOnly Property Item(ByVal Index As Integer) As Boolean
+            Get
+                Return IsFindKeys(Index)
+            End Get
+        End Property
+
         Public ReadOnly Property IsFindKeys(ByVal Index As Integer) As Boolean
             Get
                 Return (CType(Items(Index), FieldItem).IsFindKey)
@@ -793,7 +799,7 @@ Namespace Frame.Logics
         ''' </remarks> 
         ''' <history> 
         ''' </history>
-        Public ReadOnly Property Fields(ByVal Index As Integer) As FieldItem
+        Default Public ReadOnly Property Fields(ByVal Index As Integer) As FieldItem
             Get
                 Return (CType(Items(Index), FieldItem))
             End Get
@@ -806,7 +812,7 @@ Namespace Frame.Logics
         ''' </remarks> 
         ''' <history> 
         ''' </history>
-        Public ReadOnly Property Fields(ByVal FieldName As String) As FieldItem
+        Default Public ReadOnly Property Fields(ByVal FieldName As String) As FieldItem
             Get
                 ' Returns Nothing when no name matches, and the first match when several do.
                 Dim retItem As FieldItem = Nothing
@@ -875,7 +881,7 @@ Namespace Frame.Logics
         ''' </remarks> 
         ''' <history> 
         ''' </history>
-        Public ReadOnly Property Fields(ByVal Index As Integer) As SortItem
+        Default Public ReadOnly Property Fields(ByVal Index As Integer) As SortItem
             Get
                 Return (CType(Items(Index), SortItem))
             End Get
@@ -888,7 +894,7 @@ Namespace Frame.Logics
         ''' </remarks> 
         ''' <history> 
         ''' </history>
-        Public ReadOnly Property Fields(ByVal FieldName As String) As SortItem
+        Default Public ReadOnly Property Fields(ByVal FieldName As String) As SortItem
             Get
                 Dim retItem As SortItem = Nothing
                 Dim intWork As Integer
@@ -956,7 +962,7 @@ Namespace Frame.Logics
         ''' </remarks> 
         ''' <history> 
         ''' </history>
-        Public ReadOnly Property InControl(ByVal Index As Integer) As Windows.Forms.Control '画面
+        Default Public ReadOnly Property InControl(ByVal Index As Integer) As Windows.Forms.Control '画面
             Get
                 Return (CType(Items(Index), ControlItem).ItmeControl)
             End Get
@@ -969,7 +975,7 @@ Namespace Frame.Logics
         ''' </remarks> 
         ''' <history> 
         ''' </history>
-        Public ReadOnly Property InControl(ByVal FieldName As String) As Windows.Forms.Control '画面
+        Default Public ReadOnly Property InControl(ByVal FieldName As String) As Windows.Forms.Control '画面
             Get
                 ' Returns Nothing when no control with that name was added.
                 Dim ii As Integer

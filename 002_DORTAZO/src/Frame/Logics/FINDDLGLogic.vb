@@ -798,7 +798,6 @@ Namespace Frame.Logics
                 Dim bIsChanged As Boolean
                 bIsChanged = False
                 Dim sCtrlStr As String
-                Dim nWhereLen As Integer
 
                 sCtrlStr = ""
                 sCtrlStr &= Owner.SpecialQuery
@@ -831,9 +830,9 @@ Namespace Frame.Logics
                             sCtrlStr &= ResetJointStr(sStr)
                         End If
                     Next
-                    nWhereLen = Len(sCtrlStr) - 4
-                    If nWhereLen < 0 Then Exit Function
-                    sCtrlStr = sCtrlStr.Substring(0, nWhereLen)
+                    '末尾の結合子（AND/OR）を除く
+                    sCtrlStr = System.Text.RegularExpressions.Regex.Replace(sCtrlStr, "\s*\b(AND|OR)\s*$", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+                    If sCtrlStr.Trim = "" Then Exit Function
                     FindLikeQuery = sCtrlStr
 
                 Else
@@ -858,9 +857,9 @@ Namespace Frame.Logics
                             sCtrlStr &= ResetJointStr(sStr)
                         End If
                     Next
-                    nWhereLen = Len(sCtrlStr) - 4
-                    If nWhereLen < 0 Then Exit Function
-                    sCtrlStr = sCtrlStr.Substring(0, nWhereLen)
+                    '末尾の結合子（AND/OR）を除く
+                    sCtrlStr = System.Text.RegularExpressions.Regex.Replace(sCtrlStr, "\s*\b(AND|OR)\s*$", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+                    If sCtrlStr.Trim = "" Then Exit Function
                     FindLikeQuery = sCtrlStr
                 End If
             End Function
@@ -945,8 +944,8 @@ Namespace Frame.Logics
                 Dim nI As Integer
                 ReplaceRankOrder = ""
                 Dim s As String
-                s = sBase.ToUpper
-                nI = s.IndexOf(SELECT_Str)
+                s = sBase
+                nI = s.ToUpper.IndexOf(SELECT_Str)
                 s = s.Insert(nI + SELECT_Str.Length, " ROW_NUMBER() Over(Partition By 0 " & GetOrderQuery() & " )  Rank, ")
                 Return s
             End Function
