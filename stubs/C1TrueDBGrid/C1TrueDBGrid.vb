@@ -87,8 +87,18 @@ Namespace C1.Win.C1TrueDBGrid
 
     Public Class C1DataColumn
         Friend Grid As C1TrueDBGrid
-        Public Property Caption As String = ""
+        Private mCaption As String = ""
         Public Property DataField As String = ""
+
+        Public Property Caption As String
+            Get
+                Return mCaption
+            End Get
+            Set(ByVal value As String)
+                mCaption = value
+                If Grid IsNot Nothing Then Grid.BuildView()
+            End Set
+        End Property
         Public ReadOnly Property ValueItems As New ValueItems With {.Owner = Me}
 
         Public Sub New()
