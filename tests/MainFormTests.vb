@@ -144,6 +144,10 @@ Public Class MainFormTests
             capture.SetFormImageToCapture(frm)
             Dim px As Color = capture.GetFormImage().GetPixel(frm.ClientSize.Width \ 2, frm.ClientSize.Height \ 2)
             Assert.Equal(Color.FromArgb(10, 200, 30).ToArgb(), px.ToArgb())
+            ' The hard copy button prints the screen on the printer stand-in.
+            Dim since As DateTime = DateTime.Now
+            frm.Button("BT_HARDCOPY").PerformClick()
+            Assert.True(TestEnv.PrintedSince(since))
         End Using
     End Sub
 

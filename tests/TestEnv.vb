@@ -16,6 +16,15 @@ Public Class TestEnv
         If GetSystemInfo() Is Nothing Then Example.ExampleApp.Start(Path.Combine(Root, "002_DORTAZO", "example", "settings.xml"))
     End Sub
 
+    ''' <summary>Waits for a print to land on the printer stand-in after the given time.</summary>
+    Public Shared Function PrintedSince(ByVal since As DateTime) As Boolean
+        For waited As Integer = 0 To 200
+            If IO.Directory.GetFiles("/tmp/st2-pdf").Any(Function(f) IO.File.GetLastWriteTime(f) >= since) Then Return True
+            Threading.Thread.Sleep(100)
+        Next
+        Return False
+    End Function
+
     Public Shared Sub SetSystemInfo(ByVal info As ST2SystemInfo)
         m_siSystemInfo = info
     End Sub
@@ -51,11 +60,16 @@ Public Class TestEnv
             For Each frm As Form In Application.OpenForms.Cast(Of Form).ToArray()
                 If frm.Modal Then
                     Dim fld As FieldInfo = frm.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
-                    Texts.Add(If(fld Is Nothing, frm.Text, CStr(fld.GetValue(frm))))
+                    Texts.Add(If(fld Is Nothing, AllText(frm), CStr(fld.GetValue(frm))))
                     frm.DialogResult = mAnswer
                 End If
             Next
         End Sub
+
+        ' A form's title and the texts of the text boxes on it.
+        Private Shared Function AllText(ByVal ctl As Control) As String
+            Return ctl.Text & String.Concat(ctl.Controls.Cast(Of Control).Select(Function(c) vbLf & AllText(c)))
+        End Function
 
         Public Sub Dispose() Implements IDisposable.Dispose
             mTimer.Dispose()

@@ -209,12 +209,34 @@ Namespace Reports
 
         'テキストに出力する
         Private Sub OutPutText()
+            ' データセットをCRインスタンスに関連づける
+            RptObj.SetDataSource(DSet)
 
+            '出力ファイル設定
+            Dim FilePath As String = ST2App.GetSystemInfo.GetOutPutPath & "\" & _
+                                     ST2App.GetSystemInfo.GetLoginId & "_" & _
+                                     GetOutFileId() & "_" & _
+                                     RptKeyCd & _
+                                     ".txt"
+
+            ' CrystalReportsを指定された形式で出力する。
+            RptObj.ExportToDisk(ExportFormatType.Text, FilePath)
         End Sub
 
         'CSVに出力する
         Private Sub OutPutCsv()
+            ' データセットをCRインスタンスに関連づける
+            RptObj.SetDataSource(DSet)
 
+            '出力ファイル設定
+            Dim FilePath As String = ST2App.GetSystemInfo.GetOutPutPath & "\" & _
+                                     ST2App.GetSystemInfo.GetLoginId & "_" & _
+                                     GetOutFileId() & "_" & _
+                                     RptKeyCd & _
+                                     ".csv"
+
+            ' CrystalReportsを指定された形式で出力する。
+            RptObj.ExportToDisk(ExportFormatType.CharacterSeparatedValues, FilePath)
         End Sub
 #End Region
 
