@@ -49,10 +49,13 @@ Public Class TestEnv
         Implements IDisposable
         Public ReadOnly Texts As New List(Of String)
         Private ReadOnly mAnswer As DialogResult
+        Private ReadOnly mPrepare As Action(Of Form)
         Private WithEvents mTimer As New Timer With {.Interval = 50}
 
-        Public Sub New(ByVal answer As DialogResult)
+        ' prepare, when given, fills each box before it is answered.
+        Public Sub New(ByVal answer As DialogResult, Optional ByVal prepare As Action(Of Form) = Nothing)
             mAnswer = answer
+            mPrepare = prepare
             mTimer.Start()
         End Sub
 
@@ -61,6 +64,7 @@ Public Class TestEnv
                 If frm.Modal Then
                     Dim fld As FieldInfo = frm.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
                     Texts.Add(If(fld Is Nothing, AllText(frm), CStr(fld.GetValue(frm))))
+                    If mPrepare IsNot Nothing Then mPrepare(frm)
                     frm.DialogResult = mAnswer
                 End If
             Next

@@ -805,19 +805,10 @@ Public Class ST2ExcelUtil
 		Try
 			Dim S1 As String
 			Dim S2 As String
-			' Columns up to 26 map to a single letter by adding 64 to get its character code; for
-			' example, 3 gives "C".
-			If sCol < 27 Then
-				S1 = Chr(64 + sCol)
-			Else
-				S1 = Chr(Convert.ToInt32(64 + (sCol - 1) / 26D)) + Chr(Convert.ToInt32(64 + ((sCol + (sCol - 1)) / 26D) Mod 27))
-			End If
-
-			If (sCol + cCount) < 27 Then
-				S2 = Chr(64 + sCol)
-			Else
-				S2 = Chr(Convert.ToInt32(64 + (sCol + cCount - 1) / 26D)) + Chr(Convert.ToInt32(64 + ((sCol + cCount + (sCol + cCount - 1)) / 26D) Mod 27))
-			End If
+			' Column numbers map to letters, two letters past 26; for example, 3 gives "C" and 28
+			' gives "AB". cCount is the range's last column.
+			S1 = If(sCol > 26, Chr(64 + (sCol - 1) \ 26), "") & Chr(65 + (sCol - 1) Mod 26)
+			S2 = If(cCount > 26, Chr(64 + (cCount - 1) \ 26), "") & Chr(65 + (cCount - 1) Mod 26)
 
 			' This gives an A1-style address running from sRow to sRow + rCount, so rCount is one
 			' less than the number of rows covered.
@@ -857,7 +848,10 @@ Public Class ST2ExcelUtil
 
 			' Each column gets its own range, one column wide. For example, StartRow 1, StartCol
 			' 1, column 2 and 10 rows give GetRange(1, 3, 10, 3), which returns "C1:C11".
-			aRange = GetRange(StartRow, StartCol + aConvCol, aRow, StartCol + aConvCol)
+			' The "No" column that CopyClipBoard puts first for a non-grid source shifts the data
+			' columns one to the right.
+			Dim aDataCol As Integer = StartCol + aConvCol + If(Me.XlsDataColumns.SourceIsGrid, 0, 1)
+			aRange = GetRange(StartRow, aDataCol, aRow, aDataCol)
 			mExcel.ActiveSheet.Range(aRange).Select()
 			Select Case mDataTypeList(aConvCol)
 				Case XlsDataType.dtTime, XlsDataType.dtDate
