@@ -134,6 +134,8 @@ Public Class ST2TextBoxDate
     End Sub
 
     Private Sub ST2TextBoxDate_BeforeLostFocus(ByVal sender As Object, ByVal OldVal As String, ByVal NewVal As String, ByRef HasError As Boolean) Handles Me.BeforeLostFocus
+        ' ToDate gives a date only while the text left in the box is one.
+        _DateState = IsDate(Me.TextWithSlash())
     End Sub
 
 

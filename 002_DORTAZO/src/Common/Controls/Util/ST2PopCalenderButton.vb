@@ -40,7 +40,9 @@ Namespace Common.Controls.Util
         ''' </summary>
         Public Sub InitDate(ByVal StartDate As String)
             mStartDate = StartDate
-            mStartDate = mStartDate.Replace("/", "")
+            ' The calendar reads the date with slashes, so "20240510" and "2024/05/10" both open
+            ' on that day.
+            mStartDate = DORTAZO.Common.Util.ST2DateUtil.ConvDateStringToWithSlash(mStartDate.Replace("/", ""))
         End Sub
 #End Region
 
