@@ -123,6 +123,32 @@ Public Class MainFormTests
         End Using
     End Sub
 
+    ' A screen whose title and label come from FormsXml.
+    Public Class LabelledScreen
+        Inherits DORTAZO.Common.App.ST2Form
+        Public LB_Name As New Label
+        Public Sub New()
+            MyBase.New("TESTFORM", "")
+            Controls.Add(LB_Name)
+        End Sub
+    End Class
+
+    <Fact>
+    Public Sub D9_TitleAndLabelsComeFromFormsXml()
+        Dim xmlFile As String = IO.Path.Combine(DORTAZO.Common.App.ST2App.GetSystemInfo().GetEnvironmentFilePath(), "FormsXml", "TESTFORM.xml")
+        IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(xmlFile))
+        IO.File.WriteAllText(xmlFile, "<DefFormItems><FormTitle Text=""テスト画面""/><FormItem Name=""LB_Name"" Text=""名称""/></DefFormItems>")
+        Try
+            Using frm As New LabelledScreen
+                frm.Show()
+                Assert.Equal("テスト画面", frm.Text)
+                Assert.Equal("名称", frm.LB_Name.Text)
+            End Using
+        Finally
+            IO.File.Delete(xmlFile)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub D9_TitleDoubleClickShowsTheDataSet()
         Using frm As LoggingScreen = Open(ST2ToolBarGroupType.EntryNormalWithPrint)
