@@ -48,6 +48,22 @@ Public Class AppTests
     End Sub
 
     <Fact>
+    Public Sub D1_TheSeventhWindowIsRefusedWithAMessage()
+        Dim mgr As New ST2FormManager
+        Dim forms As New List(Of ST2Form)
+        For i As Integer = 1 To 6
+            forms.Add(New ST2Form("F1", ""))
+            mgr.Display(forms.Last())
+        Next
+        Using answer As New TestEnv.ModalAnswer(DialogResult.OK)
+            Dim shown As Boolean = mgr.Display(New ST2Form("F2", ""))
+            Assert.False(shown)
+            Assert.Contains("5画面までしか開けません", answer.Texts.Single())
+        End Using
+        forms.ForEach(Sub(f) f.Dispose())
+    End Sub
+
+    <Fact>
     Public Sub D2_MessageTextComesFromTheFileWithItsParameters()
         Using answer As New TestEnv.ModalAnswer(DialogResult.Cancel)
             Assert.Equal(DialogResult.Cancel, ST2Message2.Show("SYS001"))
