@@ -25,10 +25,6 @@ Public Class TestEnv
         Return False
     End Function
 
-    Public Shared Sub SetSystemInfo(ByVal info As ST2SystemInfo)
-        m_siSystemInfo = info
-    End Sub
-
     Public Shared Function Sql(ByVal ParamArray statements() As String) As Object
         Init()
         Dim db As New ST2DBAccess
