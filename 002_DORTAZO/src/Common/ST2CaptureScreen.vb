@@ -16,18 +16,6 @@ Namespace Common
 	''' -----------------------------------------------------------------------
 	Public Class ST2CaptureScreen
 
-#Region "メンバー定数定義"
-
-		''' -----------------------------------------------------------------------
-		''' メンバー定数定義
-		''' -----------------------------------------------------------------------
-		Private Declare Function BitBlt Lib "gdi32.dll" _
-		(ByVal hdcDest As IntPtr, ByVal nXDest As Integer, ByVal nYDest As Integer, _
-		 ByVal nWidth As Integer, ByVal nHeight As Integer, ByVal hdcSrc As IntPtr, _
-		 ByVal nXSrc As Integer, ByVal nYSrc As Integer, ByVal dwRop As Integer) As Long
-
-#End Region
-
 #Region "メンバー変数定義"
 		''' -----------------------------------------------------------------------
 		''' メンバー変数定義
@@ -52,8 +40,6 @@ Namespace Common
 		Public Sub SetFormImageToCapture(ByVal frm As System.Windows.Forms.Form)
 
             Try
-				Dim hdcoriginal As IntPtr
-				Dim hdcmemory As IntPtr
                 Dim gformcomponent As System.Drawing.Graphics
                 Dim gformmemory As System.Drawing.Graphics
                 ' The capture reads from the form's window as it is on screen, so only what is
