@@ -29,7 +29,7 @@ Public Class AppTests
         Dim mgr As New ST2FormManager
         Dim forms As New List(Of ST2Form)
         Try
-            For i As Integer = 1 To 5
+            For i As Integer = 1 To 4
                 forms.Add(New ST2Form("F1", ""))
                 Assert.True(mgr.Display(forms.Last()))
             Next
@@ -39,7 +39,7 @@ Public Class AppTests
             Assert.True(mgr.CloseForm(forms(2)))
             Assert.True(mgr.ActivateDisplay("F1", "1"))
             Assert.False(mgr.ActivateDisplay("NONE"))
-            Assert.Equal(4, mgr.GetInstanceFormCount("F1"))
+            Assert.Equal(3, mgr.GetInstanceFormCount("F1"))
         Finally
             For Each f As ST2Form In forms
                 f.Dispose()
@@ -48,10 +48,10 @@ Public Class AppTests
     End Sub
 
     <Fact>
-    Public Sub D1_TheSeventhWindowIsRefusedWithAMessage()
+    Public Sub D1_TheSixthWindowIsRefusedWithAMessage()
         Dim mgr As New ST2FormManager
         Dim forms As New List(Of ST2Form)
-        For i As Integer = 1 To 6
+        For i As Integer = 1 To 5
             forms.Add(New ST2Form("F1", ""))
             mgr.Display(forms.Last())
         Next

@@ -96,6 +96,14 @@ Public Class ControlTests
             GetType(MonthCalendar).GetMethod("OnDateSelected", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(month, New Object() {New DateRangeEventArgs(month.SelectionStart, month.SelectionEnd)})
             Assert.Equal("2024/05/10", chosen)
             calendar.Close()
+            ' Escape closes the calendar without sending a date.
+            chosen = Nothing
+            Raise(button, "OnClick", EventArgs.Empty)
+            calendar = Application.OpenForms.OfType(Of ST2CalenderForm).Single()
+            Raise(calendar, "OnKeyDown", New KeyEventArgs(Keys.Escape))
+            Assert.False(calendar.Visible)
+            Assert.Null(chosen)
+            calendar.Close()
             ' yyyy/MM/99 becomes the month's last day on leave.
             box.InTextBox.Text = "20240299"
             EnterAndLeave(box.InTextBox)
@@ -150,6 +158,10 @@ Public Class ControlTests
         Assert.False(ST2DateUtil.IsDateString("20230229"))
         Assert.Equal(ST2JapaneseEra.Heisei, ST2DateUtil.GregorianDateToEra("19950101"))
         Assert.Equal("7", ST2DateUtil.GregorianDateToYear("19950101").TrimStart("0"c))
+        Assert.Equal(ST2JapaneseEra.Reiwa, ST2DateUtil.GregorianDateToEra("20200101"))
+        Assert.True(ST2DateUtil.IsJapaneseDate("20200101"))
+        Assert.False(ST2DateUtil.IsJapaneseDate("18000101"))
+        Assert.False(ST2DateUtil.IsJapaneseDate("20230229"))
         Assert.True(ST2NumUtil.CheckRange(5, 1, 10))
         Assert.False(ST2NumUtil.CheckRange(11, 1, 10))
         Assert.True(ST2StringUtil.IsDoubleByteString("あい"))

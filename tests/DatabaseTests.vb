@@ -118,11 +118,14 @@ Public Class DatabaseTests
     Public Sub D7_RightsComeFromTheUsersRoleOnTheScreen()
         TestEnv.Sql("DELETE FROM SMNU WHERE ROL_ID_KBN = 'T7'", "DELETE FROM MUSR WHERE USR_ID_CD = 'T7USER'",
                     "INSERT INTO MUSR (USR_ID_CD, ROL_ID_KBN) VALUES ('T7USER', 'T7')",
-                    "INSERT INTO SMNU (ROL_ID_KBN, PRG_ID_CD, UPD_CTL_FLG, REF_CTL_FLG) VALUES ('T7', 'T7REF', '0', '1')")
+                    "INSERT INTO SMNU (ROL_ID_KBN, PRG_ID_CD, UPD_CTL_FLG, REF_CTL_FLG) VALUES ('T7', 'T7REF', '0', '1')",
+                    "INSERT INTO SMNU (ROL_ID_KBN, PRG_ID_CD, UPD_CTL_FLG, REF_CTL_FLG) VALUES ('T7', 'T7NONE', '0', '0')")
         Assert.Equal("T7", ST2AuthorityManager.GetUserAuthorityID("T7USER").Trim())
         Dim row As DataRow = ST2AuthorityManager.GetFormAuthorityRow("T7USER", "T7REF")
         Assert.False(ST2AuthorityManager.IsModifyAbleForm(row))
         Assert.True(ST2AuthorityManager.IsRefAbleForm(row))
+        Assert.True(ST2AuthorityManager.IsUseableForm(row))
+        Assert.False(ST2AuthorityManager.IsUseableForm(ST2AuthorityManager.GetFormAuthorityRow("T7USER", "T7NONE")))
         Assert.Null(ST2AuthorityManager.GetFormAuthorityRow("T7USER", "NOSUCH"))
     End Sub
 

@@ -117,6 +117,31 @@ Public Class FindDialogTests
     End Sub
 
     <Fact>
+    Public Sub D13_TypedTextKeepsItsCaseJointsAreWholeWordsAndClearedConditionsCountAll()
+        TestEnv.Sql("DELETE FROM MSND WHERE SND_CLS_KBN = 'FM'",
+                    "INSERT INTO MSND (SND_CLS_KBN, SND_ID_CD, SND_ID_NM) VALUES ('FM', 'M1', 'Apple pie'), ('FM', 'M2', 'Apple'), ('FM', 'M3', 'apple')")
+        Using answer As New TestEnv.ModalAnswer(DialogResult.OK), dlg As New MsndFindDialog(JointType.tAnd)
+            dlg.SpecialQuery = ""
+            ' A condition on a table alias that begins with the letters OR.
+            dlg.Logic.TableName = "MSND ORIG"
+            dlg.Logic.BaseSQL = "SELECT SND_ID_CD, SND_ID_NM FROM MSND ORIG"
+            dlg.CK_First.CheckValue = "ORIG.SND_ID_CD <> 'M2' AND"
+            dlg.Show()
+            dlg.TX_Name.Text = "Apple"
+            dlg.Find()
+            Assert.Equal(New String() {"M1", "M2"}, dlg.Codes())
+            dlg.CK_First.Checked = True
+            dlg.Find()
+            Assert.Equal(New String() {"M1"}, dlg.Codes())
+            Assert.Equal(" 1/1", dlg.Logic.PageCounter())
+            dlg.TX_Name.Text = ""
+            dlg.CK_First.Checked = False
+            dlg.Find()
+            Assert.Equal(" 1/" & TestEnv.Sql("SELECT COUNT(*) FROM MSND").ToString(), dlg.Logic.PageCounter())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub D13_OkReturnsTheChosenRowAndCancelReturnsCancel()
         Using dlg As New MsndFindDialog(JointType.tAnd)
             dlg.Show()

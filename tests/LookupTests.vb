@@ -99,6 +99,8 @@ Public Class LookupTests
         Assert.Equal("20040920", com.GetBundleDate("20040810", "20", "1", 1))
         Assert.Equal("20041020", com.GetBundleDate("20040825", "20", "1", 1))
         Assert.Equal("20040229", com.GetBundleDate("20040131", "31", "1", 1))
+        ' A one-digit closing day is compared as a day, not as text.
+        Assert.Equal("20241005", com.GetBundleDate("20240810", "5", "2", 1))
         Assert.Null(com.GetBundleDate("2004013", "20", "1", 1))
     End Sub
 

@@ -22,8 +22,20 @@ Public Class UtilTests
     Public Sub ShiftJisCountsDoubleByteCharactersTwice()
         Assert.Equal(3, ST2StringUtil.GetByte("Aあ"))
         Assert.Equal(New String() {"あい", "う"}, ST2StringUtil.GetSplitByteString("あいう", 4))
+        Assert.Equal(New String() {"AB", "漢", "字"}, ST2StringUtil.GetSplitByteString("AB漢字", 3))
+        Assert.Equal(3, ST2NumUtil.GetByte("Aあ"))
         Assert.True(ST2StringUtil.IsSingleByteString("ABC"))
         Assert.False(ST2StringUtil.IsSingleByteString("Aあ"))
+    End Sub
+
+    <Fact>
+    Public Sub NumbersAreConvertedAndTheirDigitsCountedWithoutTheSign()
+        Dim intPos, intNeg As Integer
+        Assert.True(ST2NumUtil.GetNumberOfLengthInfo("-12,345.678", intPos, intNeg))
+        Assert.Equal({5, 3}, {intPos, intNeg})
+        ST2NumUtil.GetNumberOfLengthInfo("-1,234", intPos, intNeg)
+        Assert.Equal({4, 0}, {intPos, intNeg})
+        Assert.Equal(-1234, ST2NumUtil.ConvStringToInt("-1,234"))
     End Sub
 
 End Class

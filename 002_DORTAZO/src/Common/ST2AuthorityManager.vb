@@ -196,16 +196,12 @@ Namespace Common
 
 			'更新可能の場合
 			If IsModifyAbleForm(drFormAuthorityRow) = True Then
-
+				blnReturnValue = True
 			End If
 
 			If IsRefAbleForm(drFormAuthorityRow) = True Then
-
+				blnReturnValue = True
 			End If
-
-			' Reached for any row that is not Nothing, so the result does not depend on the flags
-			' checked above.
-			blnReturnValue = True
 
 			Return blnReturnValue
 

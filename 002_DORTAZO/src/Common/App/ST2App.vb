@@ -53,6 +53,7 @@ Namespace Common.App
             ' Application.Exit asks every message loop to end and closes open forms, returning
             ' before they have finished.
             System.Windows.Forms.Application.Exit()
+            Return True
 
         End Function
 

@@ -377,7 +377,7 @@ Namespace Common.App
 
             ' GetFormCount counts only registered sub-windows. The message receives the limit to
             ' display.
-            If Me.GetFormCount() > MAX_DISPLAY_FORM Then
+            If Me.GetFormCount() >= MAX_DISPLAY_FORM Then
                 ST2Message2.Show("APP150", "", MAX_DISPLAY_FORM)
             Else
                 ' A duplicate instance returns False with no message. The caller can use

@@ -559,7 +559,7 @@ Namespace Common.Util
         ''' <remarks></remarks>
         Public Shared Function GetJapaneseEraNameList() As String()
             ' A new array is built on each call. Its order defines the era index.
-            Return New String() {"明治", "大正", "昭和", "平成"}
+            Return New String() {"明治", "大正", "昭和", "平成", "令和"}
         End Function
 
         ''' <summary>
@@ -586,6 +586,7 @@ Namespace Common.Util
             htEra.Add(GetJapaneseEraName(ST2JapaneseEra.Taisyo), ST2JapaneseEra.Taisyo)
             htEra.Add(GetJapaneseEraName(ST2JapaneseEra.Syowa), ST2JapaneseEra.Syowa)
             htEra.Add(GetJapaneseEraName(ST2JapaneseEra.Heisei), ST2JapaneseEra.Heisei)
+            htEra.Add(GetJapaneseEraName(ST2JapaneseEra.Reiwa), ST2JapaneseEra.Reiwa)
             Return htEra
         End Function
 
@@ -596,6 +597,13 @@ Namespace Common.Util
         ''' <returns>真偽</returns>
         ''' <remarks></remarks>
         Public Shared Function IsJapaneseDate(ByVal strGregorianDateBy8Byte As String) As Boolean
+            Dim dtDate As DateTime
+            Dim culture As New System.Globalization.CultureInfo("ja-JP", True)
+            culture.DateTimeFormat.Calendar = New System.Globalization.JapaneseCalendar
+            '日付でない、または和暦の範囲より前の場合はFalse
+            If Not DateTime.TryParseExact(strGregorianDateBy8Byte, "yyyyMMdd", Nothing, Globalization.DateTimeStyles.None, dtDate) Then Return False
+            If dtDate < culture.DateTimeFormat.Calendar.MinSupportedDateTime Then Return False
+            Return GetJapaneseEraHTList.ContainsKey(dtDate.ToString("gg", culture))
         End Function
 
         ''' <summary>

@@ -116,7 +116,7 @@ Namespace Common.Util
 				' character would pass SpritByte. For example, "あいう" with SpritByte 4 gives
 				' {"あい","う"}.
 				If j + 1 > StringData.Length - 1 Then
-					lngByte = enc.GetByteCount(sb.ToString() & strChar(j))
+					lngByte = enc.GetByteCount(sb.ToString())
 				Else
 					lngByte = enc.GetByteCount(sb.ToString() & strChar(j + 1))
 				End If
@@ -179,6 +179,7 @@ Namespace Common.Util
 		''' </summary>
 		''' <returns>文字列を変換した整数</returns>
 		Public Shared Function ConvStringToInt(ByVal inDat As String) As Integer
+			Return CInt(inDat)
 		End Function
 
 		''' <summary>
@@ -197,6 +198,7 @@ Namespace Common.Util
 		'''	<param	name="inDat">文字列</param>
 		'''	<returns>バイト数</returns>
 		Public Shared Function GetByte(ByVal inDat As String) As Integer
+			Return ST2StringUtil.GetByte(inDat)
 		End Function
 
 		''' <summary>
@@ -271,7 +273,7 @@ Namespace Common.Util
 				'小数点が検出されない場合
 				If intPoint = -1 Then
 					If NumAmt.IndexOf("-") >= 0 Then
-						' With no decimal point, a minus sign is not counted. For example,
+						' A minus sign is not counted, with or without a decimal point. For example,
 						' "-1,234" gives intPos 4 and intNeg 0, and "12.50" gives 2 and 2.
 						intPos = NumAmt.Length - 1
 					Else
@@ -281,7 +283,7 @@ Namespace Common.Util
 				Else
 					'小数点が検出された場合
 					'小数点より左の桁数
-					intPos = intPoint
+					intPos = NumAmt.Substring(0, intPoint).Replace("-", "").Length
 					'小数点より右の桁数
 					NumAmt = NumAmt.Substring(intPoint + 1)
 					intNeg = NumAmt.Length

@@ -780,12 +780,6 @@ Namespace Frame.Logics
         ''' </remarks> 
         ''' <history> 
         ''' </history>
-        Public ReadOnly Property Item(ByVal Index As Integer) As Boolean
-            Get
-                Return IsFindKeys(Index)
-            End Get
-        End Property
-
         Public ReadOnly Property IsFindKeys(ByVal Index As Integer) As Boolean
             Get
                 Return (CType(Items(Index), FieldItem).IsFindKey)

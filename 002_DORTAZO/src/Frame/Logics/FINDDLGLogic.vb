@@ -272,7 +272,7 @@ Namespace Frame.Logics
             Dim sTmp As String
             Dim bRet As Boolean
             For nI = 0 To oFieldList.Items.Count - 1
-                If oFieldList.Item(nI) Then
+                If oFieldList.IsFindKeys(nI) Then
                     sTmp = oFieldList.Fields(nI).Data
                     If sTmp = "" Then
                         bRet = False
@@ -749,21 +749,23 @@ Namespace Frame.Logics
             '条件文の先頭の ｢OR｣・｢AND｣ を末尾に移す
             Private Function ResetJointStr(ByVal s As String) As String
 
-                s = s.ToUpper.Trim
+                s = s.Trim
+                Dim u As String = s.ToUpper & " "
 
-                '先頭のOR、ANDを削除
-                If s.IndexOf("OR") = 0 Then
+                '先頭のOR、AND（語として）を末尾へ移す
+                If u.StartsWith("OR ") Then
                     s = s.Remove(0, 2)
                     s &= " OR"
-                ElseIf s.IndexOf("AND") = 0 Then
+                ElseIf u.StartsWith("AND ") Then
                     s = s.Remove(0, 3)
                     s &= " AND"
                 End If
 
-                If s.LastIndexOf("OR") = s.Length - 2 Then
+                u = " " & s.ToUpper
+                If u.EndsWith(" OR") Then
                     s = s.Remove(s.Length - 2, 2)
                     s &= "OR "
-                ElseIf s.LastIndexOf("AND") = s.Length - 3 Then
+                ElseIf u.EndsWith(" AND") Then
                     s = s.Remove(s.Length - 3, 3)
                     s &= "AND "
                 End If
@@ -961,6 +963,7 @@ Namespace Frame.Logics
 
                 mSQL_Where = ""
                 mSQL_InLineWhere = ""
+                mSQL_RowCountWhere = Nothing
 
                 sCtrlStr &= "WHERE " & vbCrLf
 

@@ -140,6 +140,8 @@ Namespace Common.Controls.Util
 
             Me.Refresh()
 
+            '取消の場合は日付を送らない
+            If IsCancel Then Exit Sub
             If WithSlash = False Then
                 RaiseEvent OnSelectedDate(Me, TextWithOutSlash())
             Else

@@ -35,8 +35,8 @@ Namespace Common.Controls.Util
 
 #Region "Public Function"
         ''' <summary>
-        ''' Slashes are stripped, so a "yyyy/MM/dd" string is stored as "yyyyMMdd" and counts as 8
-        ''' characters in the check on click.
+        ''' The date is kept as "yyyy/MM/dd", with slashes, whether it is given with them or as
+        ''' "yyyyMMdd"; it passes the 8-character check on click.
         ''' </summary>
         Public Sub InitDate(ByVal StartDate As String)
             mStartDate = StartDate

@@ -959,7 +959,7 @@ Namespace Frame.Logics.Common
                     chkBundleDate = "99"
                     '締日が存在する場合
                 Else
-                    chkBundleDate = BundleDate
+                    chkBundleDate = Integer.Parse(BundleDate).ToString("00")
                 End If
 
                 chkTargetDate = TargetDate.ToString.Substring(6, 2)
