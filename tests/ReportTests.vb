@@ -65,10 +65,12 @@ Public Class ReportTests
             Dim manager As New SlipPrintManager(pair.Item1)
             manager.OutPutData(Items())
             Dim text As String = File.ReadAllText(outFile)
+            Assert.Contains("りんご", text)
+            ' CSV holds the rows alone.
+            If pair.Item2 = ".csv" Then Continue For
             Assert.Contains("STLOGINID = ' EXAMPLE '", text)
             Assert.Contains("TITLE = '納品書'", text)
             Assert.Contains("NOTE = 'O''Neil'", text)
-            Assert.Contains("りんご", text)
         Next
     End Sub
 

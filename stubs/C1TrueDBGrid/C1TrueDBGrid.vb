@@ -83,6 +83,15 @@ Namespace C1.Win.C1TrueDBGrid
             Next
             Return value
         End Function
+
+        ' The Value of the item shown as this display value, or the display value itself.
+        Friend Function ValueOf(ByVal display As Object) As Object
+            If Not Translate Then Return display
+            For Each item As ValueItem In Values
+                If Object.Equals(CStr(item.DisplayValue), CStr(If(IsDBNull(display), Nothing, display))) Then Return item.Value
+            Next
+            Return display
+        End Function
     End Class
 
     Public Class C1DataColumn
@@ -263,7 +272,7 @@ Namespace C1.Win.C1TrueDBGrid
             View.RowHeadersWidth = 20
             Controls.Add(View)
             AddHandler View.CellValueNeeded, Sub(s, e) e.Value = GetValue(e.RowIndex, ColumnOf(e.ColumnIndex))
-            AddHandler View.CellValuePushed, Sub(s, e) SetValue(e.RowIndex, ColumnOf(e.ColumnIndex), e.Value)
+            AddHandler View.CellValuePushed, Sub(s, e) SetValue(e.RowIndex, ColumnOf(e.ColumnIndex), ColumnOf(e.ColumnIndex).ValueItems.ValueOf(e.Value))
             AddHandler View.CellFormatting, AddressOf View_CellFormatting
             AddHandler View.CurrentCellChanged, Sub(s, e) If View.CurrentCell IsNot Nothing Then mRow = View.CurrentCell.RowIndex
             AddHandler View.DataError, Sub(s, e) e.ThrowException = False

@@ -1,6 +1,7 @@
 ' Stand-in for Crystal Reports, a report renderer that can't be had here. It keeps a report's
-' formula fields and data, and gives them as plain text: exported to a file whatever the
-' format, printed through a PrintDocument on the named printer, and shown in the viewer.
+' formula fields and data, and gives them as plain text: exported to a file (as comma-separated
+' rows of its data for CSV, as that text for every other format), printed through a
+' PrintDocument on the named printer, and shown in the viewer.
 Namespace CrystalDecisions.Shared
     Public Enum ExportFormatType
         NoFormat
@@ -92,8 +93,23 @@ Namespace CrystalDecisions.CrystalReports.Engine
             Return sb.ToString()
         End Function
 
+        ' Each table's rows, a value holding a comma, a quote or a line break quoted.
+        Private Function ToCsv() As String
+            Dim sb As New System.Text.StringBuilder
+            If mData IsNot Nothing Then
+                For Each tbl As DataTable In mData.Tables
+                    For Each row As DataRow In tbl.Rows
+                        sb.AppendLine(String.Join(",", row.ItemArray.Select(Function(v) Convert.ToString(v)).Select(
+                            Function(v) If(v.IndexOfAny({","c, """"c, ControlChars.Cr, ControlChars.Lf}) >= 0, """" & v.Replace("""", """""") & """", v))))
+                    Next
+                Next
+            End If
+            Return sb.ToString()
+        End Function
+
         Public Sub ExportToDisk(ByVal formatType As CrystalDecisions.Shared.ExportFormatType, ByVal fileName As String)
-            System.IO.File.WriteAllText(fileName, ToText(), System.Text.Encoding.UTF8)
+            Dim text As String = If(formatType = CrystalDecisions.Shared.ExportFormatType.CharacterSeparatedValues, ToCsv(), ToText())
+            System.IO.File.WriteAllText(fileName, text, System.Text.Encoding.UTF8)
         End Sub
 
         Public Sub PrintToPrinter(ByVal nCopies As Integer, ByVal collated As Boolean, ByVal startPageN As Integer, ByVal endPageN As Integer)
