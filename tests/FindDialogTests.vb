@@ -134,6 +134,12 @@ Public Class FindDialogTests
             dlg.Find()
             Assert.Equal(New String() {"M1"}, dlg.Codes())
             Assert.Equal(" 1/1", dlg.Logic.PageCounter())
+            ' A joint written against a parenthesis.
+            dlg.CK_First.Checked = False
+            dlg.CK_First.CheckValue = "AND(ORIG.SND_ID_CD <> 'M1')"
+            dlg.CK_First.Checked = True
+            dlg.Find()
+            Assert.Equal(New String() {"M2"}, dlg.Codes())
             dlg.TX_Name.Text = ""
             dlg.CK_First.Checked = False
             dlg.Find()

@@ -51,6 +51,11 @@ Namespace C1.Win.C1TrueDBGrid
     Public Class ValueItem
         Public Property Value As Object
         Public Property DisplayValue As Object
+
+        ' A combo cell lists and pushes each item by its text, so that text is the name shown.
+        Public Overrides Function ToString() As String
+            Return CStr(DisplayValue)
+        End Function
     End Class
 
     Public Class ValueItemCollection

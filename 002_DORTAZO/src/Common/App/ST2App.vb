@@ -51,9 +51,10 @@ Namespace Common.App
         Public Shared Function Quit() As Boolean
 
             ' Application.Exit asks every message loop to end and closes open forms, returning
-            ' before they have finished.
-            System.Windows.Forms.Application.Exit()
-            Return True
+            ' before they have finished; a form that refuses to close sets Cancel.
+            Dim e As New System.ComponentModel.CancelEventArgs
+            System.Windows.Forms.Application.Exit(e)
+            Return Not e.Cancel
 
         End Function
 

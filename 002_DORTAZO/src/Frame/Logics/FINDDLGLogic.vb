@@ -750,22 +750,21 @@ Namespace Frame.Logics
             Private Function ResetJointStr(ByVal s As String) As String
 
                 s = s.Trim
-                Dim u As String = s.ToUpper & " "
+                Dim ic As System.Text.RegularExpressions.RegexOptions = System.Text.RegularExpressions.RegexOptions.IgnoreCase
 
                 '先頭のOR、AND（語として）を末尾へ移す
-                If u.StartsWith("OR ") Then
+                If System.Text.RegularExpressions.Regex.IsMatch(s, "^OR\b", ic) Then
                     s = s.Remove(0, 2)
                     s &= " OR"
-                ElseIf u.StartsWith("AND ") Then
+                ElseIf System.Text.RegularExpressions.Regex.IsMatch(s, "^AND\b", ic) Then
                     s = s.Remove(0, 3)
                     s &= " AND"
                 End If
 
-                u = " " & s.ToUpper
-                If u.EndsWith(" OR") Then
+                If System.Text.RegularExpressions.Regex.IsMatch(s, "\bOR$", ic) Then
                     s = s.Remove(s.Length - 2, 2)
                     s &= "OR "
-                ElseIf u.EndsWith(" AND") Then
+                ElseIf System.Text.RegularExpressions.Regex.IsMatch(s, "\bAND$", ic) Then
                     s = s.Remove(s.Length - 3, 3)
                     s &= "AND "
                 End If
