@@ -281,6 +281,10 @@ Namespace C1.Win.C1TrueDBGrid
             AddHandler View.CellFormatting, AddressOf View_CellFormatting
             AddHandler View.CurrentCellChanged, Sub(s, e) If View.CurrentCell IsNot Nothing Then mRow = View.CurrentCell.RowIndex
             AddHandler View.DataError, Sub(s, e) e.ThrowException = False
+            ' The BindingContext is made with the handle: made by a combo cell's first edit under Mono, its rebind
+            ' would end that edit on the first item.
+            AddHandler View.HandleCreated, Sub(s, e) GC.KeepAlive(View.BindingContext)
+            AddHandler View.EditingControlShowing, AddressOf View_EditingControlShowing
         End Sub
 
         ' A DataSet with DataMember, a DataTable or a DataView.
@@ -439,6 +443,12 @@ Namespace C1.Win.C1TrueDBGrid
             Next
             If View.Columns.Count > 0 Then View.RowCount = RowCount
             mBuilding = False
+        End Sub
+
+        ' A combo cell's edit starts on the name that the cell shows.
+        Private Sub View_EditingControlShowing(ByVal sender As Object, ByVal e As DataGridViewEditingControlShowingEventArgs)
+            Dim box As ComboBox = TryCast(e.Control, ComboBox)
+            If box IsNot Nothing Then box.SelectedIndex = box.FindStringExact(CStr(View.CurrentCell.FormattedValue))
         End Sub
 
         Private Sub View_CellFormatting(ByVal sender As Object, ByVal e As DataGridViewCellFormattingEventArgs)
