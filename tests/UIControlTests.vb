@@ -14,6 +14,12 @@ Public Class UIControlTests
             ' Something other than the background is drawn inside each control.
             Assert.True(HasInk(button, 4, 2))
             Assert.True(HasInk(text, 10, 10))
+            ' Painting the second group box leaves the paint event's Graphics usable.
+            Using bmp As New Bitmap(20, 20), g As Graphics = Graphics.FromImage(bmp)
+                Dim box As Control = frm.Controls.Find("GroupBox2", True)(0)
+                GetType(Control).GetMethod("OnPaint", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(box, New Object() {New PaintEventArgs(g, New Rectangle(0, 0, 20, 20))})
+                g.DrawLine(Pens.Black, 0, 0, 10, 10)
+            End Using
         End Using
     End Sub
 

@@ -61,12 +61,13 @@ Public Class Form1
 
     Private Sub Form1_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint
         'フォーム上に円を描く　ペイントイベント
-        e.Graphics.DrawEllipse(System.Drawing.Pens.Blue, e.ClipRectangle)
+        e.Graphics.DrawEllipse(System.Drawing.Pens.Blue, Me.ClientRectangle)
     End Sub
 
     Private Sub GroupBox2_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles GroupBox2.Paint
         Dim offset As Int32 = 20
-        Using myGraphics As System.Drawing.Graphics = e.Graphics
+        ' The Graphics belongs to the paint event, so it is used but not disposed here.
+        Dim myGraphics As System.Drawing.Graphics = e.Graphics
             Using myBrush As New System.Drawing.SolidBrush(System.Drawing.Color.Red)
                 Dim pointF1 As System.Drawing.PointF = New PointF(0.0F, CType(offset, Single))
                 Dim rectF1 As System.Drawing.RectangleF = New RectangleF(0.0F, 0.0F, CType(GroupBox2.Width(), Single), CType(GroupBox2.Height(), Single))
@@ -114,7 +115,6 @@ Public Class Form1
 
                 End Using
             End Using
-        End Using
     End Sub
 
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
