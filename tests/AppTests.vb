@@ -73,6 +73,21 @@ Public Class AppTests
             Assert.Equal("ユーザー[U1]にはこの画面の権限がありません。", answer.Texts(1))
             Assert.Equal("メッセージIDに合致する情報が見つかりません。", answer.Texts(2))
         End Using
+        ' A message file that cannot be read gives its error and no message.
+        Dim info As ST2SystemInfo = ST2App.GetSystemInfo()
+        Dim envPath As Reflection.FieldInfo = GetType(ST2SystemInfo).GetField("strEnvironmentFilePath", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Dim saved As Object = envPath.GetValue(info)
+        Dim badDir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "st2badmsg")).FullName
+        File.WriteAllText(Path.Combine(badDir, "MsgFile.xml"), "<DefMessageList><Message ID=")
+        envPath.SetValue(info, badDir)
+        Try
+            Using answer As New TestEnv.ModalAnswer(DialogResult.OK)
+                Assert.Equal(DialogResult.None, ST2Message2.Show("SYS001"))
+                Assert.Single(answer.Texts)
+            End Using
+        Finally
+            envPath.SetValue(info, saved)
+        End Try
     End Sub
 
     <Fact>

@@ -24,6 +24,10 @@ Public Class ControlTests
         Return Not e.Handled
     End Function
 
+    Private Shared Sub RefuseLeaving(ByVal sender As Object, ByVal oldVal As String, ByVal newVal As String, ByRef hasError As Boolean)
+        hasError = True
+    End Sub
+
     Private Shared Sub EnterAndLeave(ByVal ctl As Control)
         Raise(ctl, "OnGotFocus", EventArgs.Empty)
         Raise(ctl, "OnLeave", EventArgs.Empty)
@@ -61,6 +65,13 @@ Public Class ControlTests
         Assert.Equal(1234.5D, box.ToValue)
         box.DecimalPointLength = 0
         Assert.False(Typed(box, "."c))
+        ' A leading minus takes a place of its own: -1234 still takes a fifth digit.
+        box.IntegerLength = 5
+        box.Text = "-1234"
+        box.SelectionStart = 5
+        Using answer As New TestEnv.ModalAnswer(DialogResult.OK)
+            Assert.True(Typed(box, "5"c))
+        End Using
     End Sub
 
     <Fact>
@@ -95,6 +106,7 @@ Public Class ControlTests
             Assert.Equal(New Date(2024, 5, 10), month.SelectionStart.Date)
             GetType(MonthCalendar).GetMethod("OnDateSelected", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(month, New Object() {New DateRangeEventArgs(month.SelectionStart, month.SelectionEnd)})
             Assert.Equal("2024/05/10", chosen)
+            Assert.Equal(New Date(2024, 5, 10), calendar.ToDate())
             calendar.Close()
             ' Escape closes the calendar without sending a date.
             chosen = Nothing
@@ -108,6 +120,11 @@ Public Class ControlTests
             box.InTextBox.Text = "20240299"
             EnterAndLeave(box.InTextBox)
             Assert.Equal("2024/02/29", box.InTextBox.Text)
+            ' A subscriber's error keeps the focus in the box.
+            AddHandler box.BeforeLostFocus, AddressOf RefuseLeaving
+            Dim leaving As New System.ComponentModel.CancelEventArgs()
+            Raise(box.InTextBox, "OnValidating", leaving)
+            Assert.True(leaving.Cancel)
         End Using
     End Sub
 
@@ -145,6 +162,28 @@ Public Class ControlTests
             AddHandler check.ChangeSQLCode, Sub(s, c) code = c
             check.SQLCode = "A = '1' AND"
             Assert.Equal("A = '1' AND", code)
+            ' A joint counts only as a whole word at either end; none, or IS NOT NULL, parses too.
+            check.Checked = True
+            check.CheckValue = "BRAND = 'BAND' AND"
+            Assert.Equal("BRAND = 'BAND' AND", check.CheckCurrentSQLCode.GetSQLSource())
+            check.CheckValue = "COLOR = 'RED'"
+            Assert.Equal(DORTAZO.Frame.Logics.JointType.tNone, check.CheckCurrentSQLCode.JointType)
+            Assert.Equal("COLOR = 'RED' ", check.CheckCurrentSQLCode.GetSQLSource())
+            check.CheckValue = "A IS NOT NULL OR"
+            Assert.Equal("A IS NOT NULL  OR", check.CheckCurrentSQLCode.GetSQLSource())
+            ' A combo or list with nothing chosen gives no condition.
+            Dim combo As New ST2DlgCombo With {.SQLCodeValue = New String() {"X = '1' AND", "X = '2' AND"}}
+            Dim choices As New ST2DlgList With {.SQLCodeValue = combo.SQLCodeValue}
+            combo.Items.AddRange(New Object() {"一", "二"})
+            choices.Items.AddRange(New Object() {"一", "二"})
+            frm.Controls.AddRange(New Control() {combo, choices})
+            combo.SelectedIndex = 1
+            choices.SelectedIndex = 1
+            Assert.Equal("X = '2' AND", combo.SQLCode)
+            Assert.Equal("X = '2' AND", choices.SQLCode)
+            combo.SelectedIndex = -1
+            choices.SelectedIndex = -1
+            Assert.Equal("", combo.SQLCode & choices.SQLCode)
         End Using
     End Sub
 
@@ -175,6 +214,8 @@ Public Class ControlTests
             Assert.Contains("EXAMPLE", texts)
             Assert.Contains("ST2", texts)
             Assert.Contains(Common.App.ST2App.GetSystemInfo().GetEnvironmentFilePath(), texts)
+            ' The password is masked.
+            Assert.NotEqual(ChrW(0), CType(viewer.Controls.Find("TX_PASSWORD", True)(0), TextBox).PasswordChar)
         End Using
     End Sub
 

@@ -25,6 +25,13 @@ Public Class DatabaseTests
         Assert.Equal(2, db.Fill(ds, "MSND", db.CreateDataAdapter("SELECT * FROM MSND WHERE SND_CLS_KBN = 'T3'")))
         Assert.Equal("NB", ds.Tables("MSND").Rows(1)("SND_ID_NM"))
         db.CnClose()
+        ' An open provider connection can be wrapped, and names its database.
+        Using raw As New Odbc.OdbcConnection(ST2App.GetSystemInfo().GetConnectString())
+            Dim wrapped As New ST2Connection(raw)
+            wrapped.Open()
+            Assert.Equal("st2", wrapped.Database())
+            wrapped.Close()
+        End Using
 
         Dim info As ST2SystemInfo = ST2App.GetSystemInfo()
         Assert.Equal(Date.Now.ToString("yyyyMMdd"), info.GetNowDate())
@@ -41,6 +48,10 @@ Public Class DatabaseTests
         Assert.True(ds.Tables.Contains("SPRG"))
         Dim copy As DataTable = ST2DBUtil.CopyDataTable(ds, "SPRG", "SPRG2")
         Assert.Equal(ds.Tables("SPRG").Columns.Count, copy.Columns.Count)
+        ' Renaming a table to its own name keeps it in its DataSet.
+        ST2DBUtil.ChangeDataTable(ds, "SPRG", "SPRG")
+        ST2DBUtil.ChangeDataTable(ds.Tables("SPRG"), "SPRG")
+        Assert.Same(ds, ds.Tables("SPRG").DataSet)
     End Sub
 
     <Fact>
@@ -63,9 +74,18 @@ Public Class DatabaseTests
         db.BeginTrans()
         db.ExecuteNonQuery("INSERT INTO THCLA (CLA_ID_YM) VALUES ('202402')")
         db.RollBackTrans()
+        ' A split commit goes on in a new transaction.
+        db.BeginTrans()
+        db.ExecuteNonQuery("INSERT INTO THCLA (CLA_ID_YM) VALUES ('202403')")
+        db.CommitTrans(True)
+        db.ExecuteNonQuery("INSERT INTO THCLA (CLA_ID_YM) VALUES ('202404')")
+        db.RollBackTrans()
         db.CnClose()
         Assert.Equal(0, CInt(TestEnv.Sql("SELECT COUNT(*) FROM SLCK")))
-        Assert.Equal(1, CInt(TestEnv.Sql("SELECT COUNT(*) FROM THCLA")))
+        Assert.Equal(2, CInt(TestEnv.Sql("SELECT COUNT(*) FROM THCLA")))
+        ' Commit with no transaction begun does nothing.
+        Dim idle As New ST2DBAccess
+        idle.CommitTrans()
     End Sub
 
     <Fact>

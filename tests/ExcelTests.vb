@@ -26,8 +26,11 @@ Public Class ExcelTests
         Dim xls As New ST2ExcelUtil With {.IsSaveAsFile = False, .DataSource = source}
         Dim app As Excel.Application = Nothing
         AddHandler xls.OnAfterExecute, Sub(s As Object, ByRef used As Object) app = used
+        Dim pasted As XlsDataColumns = Nothing
+        AddHandler xls.OnBeforePaste, Sub(s As Object, ByRef columns As XlsDataColumns, ByRef cancel As Boolean) pasted = columns
         Assert.True(xls.BeforeExecute())
         Assert.True(xls.Execute())
+        Assert.Same(xls.XlsDataColumns, pasted)
         sheet = app.ActiveWorkbook.ActiveSheet
         Dim file As String = Path.Combine(Path.GetTempPath(), "st2export.txt")
         app.ActiveWorkbook.SaveAs(file)
@@ -75,11 +78,14 @@ Public Class ExcelTests
             Dim button As New ST2XlsButton With {.ClickOnShowProperty = True, .IsSilentMode = True}
             frm.Controls.Add(button)
             button.SetDataSource(Table())
+            Dim clicks As Integer = 0
+            AddHandler button.Click, Sub() clicks += 1
             frm.Show()
             ' The dialog opens with the current settings; OK keeps what was set in it.
             Using answer As New TestEnv.ModalAnswer(DialogResult.OK, AddressOf FillDialog)
                 button.PerformClick()
             End Using
+            Assert.Equal(1, clicks)
             Assert.Equal("明細", button.SheetName)
             Assert.Equal(3, IO.File.ReadAllLines(file).Length)
         End Using

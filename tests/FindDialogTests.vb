@@ -148,6 +148,28 @@ Public Class FindDialogTests
     End Sub
 
     <Fact>
+    Public Sub D13_AddedQueryLinesNarrowEveryPageAndAreRemovedByTextOrPosition()
+        Using dlg As New MsndFindDialog(JointType.tAnd)
+            dlg.Logic.AdditionalQuery("SND_ID_CD <> 'C001' AND")
+            dlg.Logic.AdditionalQuery("SND_ID_CD <> 'C032'")
+            dlg.Show()
+            Assert.True(dlg.Logic.ExecSQL())
+            Assert.Equal(29, dlg.Codes().Length)
+            Assert.Equal("C002", dlg.Codes()(0))
+            dlg.MoveNextPage()
+            Assert.Equal(New String() {"C031", "C033"}, dlg.Codes().Take(2).ToArray())
+            dlg.Logic.AdditionalQueryRemoveTo("SND_ID_CD <> 'C032'")
+            dlg.Logic.AdditionalQueryRemoveTo(0)
+            dlg.Find()
+            Assert.Equal(30, dlg.Codes().Length)
+            Assert.Equal("C001", dlg.Codes()(0))
+            ' The lists give their items by name and their sort as text.
+            Assert.Equal("名称", dlg.Logic.oFieldList.Field("SND_ID_NM").ColName)
+            Assert.Equal("SND_ID_CD ASC ", dlg.Logic.oSortList.CommaText())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub D13_OkReturnsTheChosenRowAndCancelReturnsCancel()
         Using dlg As New MsndFindDialog(JointType.tAnd)
             dlg.Show()

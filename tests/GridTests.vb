@@ -59,12 +59,14 @@ Public Class GridTests
             frm.InitGridParam(frm.Grid, New String() {"SND_ID_CD"})
             tbl.Rows(1)("SND_ID_NM") = "変更"
             tbl.Rows.Add("D", "追加", "")
+            tbl.Rows.Add(DBNull.Value, "キー未入力", "")
             Assert.Equal("001", Cell(frm.Grid, 0, 0).Item1)
             Assert.Equal("004", Cell(frm.Grid, 3, 0).Item1)
             Dim normal As Color = Cell(frm.Grid, 0, 1).Item2
             Assert.NotEqual(Color.Yellow, normal)
             Assert.Equal(Color.Yellow, Cell(frm.Grid, 1, 1).Item2)
             Assert.Equal(Color.Magenta, Cell(frm.Grid, 3, 2).Item2)
+            Assert.Equal(Color.Magenta, Cell(frm.Grid, 4, 2).Item2)
         End Using
     End Sub
 
@@ -81,6 +83,11 @@ Public Class GridTests
         End Using
     End Sub
 
+    Private Shared Sub PressEnter(ByVal cal As ST2CalenderCol)
+        Dim month As MonthCalendar = cal.Controls.OfType(Of MonthCalendar).Single()
+        GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(month, New Object() {New KeyEventArgs(Keys.Enter)})
+    End Sub
+
     <Fact>
     Public Sub D11_CalendarPutsTheChosenDateInTheCell()
         Using frm As New GridScreen
@@ -90,10 +97,17 @@ Public Class GridTests
             frm.Grid.Row = 1
             Dim cal As New ST2CalenderCol(frm) With {.FormatChar = "yyyy/MM/dd"}
             cal.ShowCalender("20240510", frm.Grid, frm.Grid.Splits(0).DisplayColumns("YMD"))
-            Dim month As MonthCalendar = cal.Controls.OfType(Of MonthCalendar).Single()
-            GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(month, New Object() {New KeyEventArgs(Keys.Enter)})
+            Assert.Equal(New Date(2024, 5, 10), cal.ToDate())
+            Assert.Equal(20240510, cal.ToInteger())
+            PressEnter(cal)
             Assert.Equal("2024/05/10", tbl.Rows(1)("YMD"))
             Assert.Same(frm.Grid, cal.ParentGrid)
+            ' Enter goes through the check rule as a click does: a refused date leaves the cell.
+            Dim refusing As New ST2CalenderCol(frm) With {.DeleGateCheckLogic = Function(d) True}
+            frm.Grid.Row = 2
+            refusing.ShowCalender("20240601", frm.Grid, frm.Grid.Splits(0).DisplayColumns("YMD"))
+            PressEnter(refusing)
+            Assert.Equal("", tbl.Rows(2)("YMD"))
         End Using
     End Sub
 

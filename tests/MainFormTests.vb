@@ -102,6 +102,8 @@ Public Class MainFormTests
             frm.PressKey(Keys.F1)
             frm.PressKey(Keys.F2)
             Assert.Equal(New String() {"CheckExecute"}, frm.Log.ToArray())
+            ' Enter with no active control (the form itself has focus) does nothing.
+            frm.SetFocus(frm, Nothing, Keys.Enter)
             frm.PressKey(Keys.F12)
             Assert.False(frm.Visible)
         End Using

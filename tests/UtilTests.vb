@@ -16,6 +16,9 @@ Public Class UtilTests
         Assert.Equal("20080229", util.ChangeMonth("20080131", 1))
         Assert.Equal("20080101", util.ChangeDay("20071231", 1))
         Assert.Equal("20090228", util.ChangeYear("20080229", 1))
+        ' The open end 9999/99/99 is later than any date and equal to itself.
+        Assert.Equal(1, ST2DateUtil.CompareDateTo("99999999", "20071231"))
+        Assert.Equal(0, ST2DateUtil.CompareDateTo("9999/99/99", "99999999"))
     End Sub
 
     <Fact>

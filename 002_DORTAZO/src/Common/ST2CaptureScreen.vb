@@ -54,6 +54,8 @@ Namespace Common
                 ' Copies the client rectangle from the form's origin (0,0) on screen to the
                 ' bitmap's origin (0,0).
                 gformmemory.CopyFromScreen(frm.PointToScreen(System.Drawing.Point.Empty), System.Drawing.Point.Empty, frm.ClientSize)
+                gformmemory.Dispose()
+                gformcomponent.Dispose()
 
             Catch ex As System.Exception
                 ' Failures are logged and shown as SYS012 rather than thrown. MemoryImg may then

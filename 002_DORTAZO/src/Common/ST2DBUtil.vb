@@ -120,7 +120,10 @@ Namespace Common
 			Dim pagekey(primarycount - 1) As DataColumn
 			Dim i As Integer = 0
 
-			If PrimaryKeys.Length <= 0 Then Return
+			If PrimaryKeys.Length <= 0 Then
+				If eConst Then table.DataSet.EnforceConstraints = True
+				Return
+			End If
 
 			Debug.Write("Set PrimaryKey:")
 			For Each column As String In PrimaryKeys
@@ -312,11 +315,11 @@ Namespace Common
 												ByVal TableName As String, _
 												ByVal newTableName As String)
 
-			' Any existing table with the new name is removed first, so the rename cannot collide.
+			' Any other table with the new name is removed first, so the rename cannot collide.
 			' CanRemove keeps this silent when no such table exists.
 			Try
-				'変更テーブルをデータセットに存在するならば
-				RemoveDataTable(targetDataSet, newTableName)
+				'変更テーブルをデータセットに存在するならば（変更元そのものは除かない）
+				If targetDataSet.Tables(newTableName) IsNot targetDataSet.Tables(TableName) Then RemoveDataTable(targetDataSet, newTableName)
 
 				' A missing source name leaves targetTable as Nothing and throws on the rename.
 				Dim targetTable As System.Data.DataTable = targetDataSet.Tables(TableName)
@@ -348,8 +351,8 @@ Namespace Common
 			Try
 				' A table without a DataSet makes RemoveDataTable throw.
 				Dim targetDataSet As System.Data.DataSet = motoDataTable.DataSet
-				'変更テーブルをデータセットに存在するならば
-				RemoveDataTable(targetDataSet, newTableName)
+				'変更テーブルをデータセットに存在するならば（変更元そのものは除かない）
+				If targetDataSet.Tables(newTableName) IsNot motoDataTable Then RemoveDataTable(targetDataSet, newTableName)
 
 				motoDataTable.TableName = newTableName
 

@@ -68,6 +68,7 @@ Namespace Common
                 ' settings, ends in this message box.
                 Return
             Finally
+                If Not log Is Nothing Then log.Close()
                 log = Nothing
             End Try
 

@@ -58,8 +58,10 @@ Namespace Common
                 msgDoc.Load(msgFilePath)
 
             Catch ex As System.Exception
+                ' The message file itself cannot be read, so the error is shown without it.
                 ST2ErrorManager.WriteLog(ex)
-                Show("SYS012", "", ST2ErrorManager.GetErrorInfo(ex))
+                MessageBox.Show(ST2ErrorManager.GetErrorInfo(ex), title, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Return ret
             End Try
 
             isFound = False

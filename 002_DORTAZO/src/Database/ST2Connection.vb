@@ -36,7 +36,7 @@ Namespace Database
 
         End Sub
 
-        Public Sub New(ByVal IDbConnection As System.Data.IDbCommand)
+        Public Sub New(ByVal IDbConnection As System.Data.IDbConnection)
             Select Case TypeName(IDbConnection)
                 Case "OleDbConnection"
                     Me.m_objST2DBSomething = IDbConnection
@@ -103,8 +103,8 @@ Namespace Database
 
             Return prmConnectionState
         End Function
-        Public Function Database() As System.Data.ConnectionState
-            Dim strName As System.Data.ConnectionState
+        Public Function Database() As String
+            Dim strName As String
             If IsNothing(Me.m_objST2DBSomething) Then
                 Return strName
             Else

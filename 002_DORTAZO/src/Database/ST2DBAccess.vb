@@ -241,7 +241,13 @@ Namespace Database
             End If
 
             ' Only commands and adapters created after this line receive the new transaction.
-            Trans = Conn.BeginTransaction()
+            ' If it cannot begin, the lock record just written is removed again.
+            Try
+                Trans = Conn.BeginTransaction()
+            Catch
+                UnlockDB()
+                Throw
+            End Try
 
         End Sub
 
@@ -275,10 +281,12 @@ Namespace Database
                 If Not IsNothing(Trans) Then
                     Trans.Commit()
                 End If
-                ' With bTransContinue True the Trans reference is kept and IsBeginTransaction
-                ' stays True, but the SLCK record is still released below.
+                ' With bTransContinue True a new transaction is begun for the commands that follow,
+                ' and IsBeginTransaction stays True, but the SLCK record is still released below.
                 If bTransContinue = False Then
                     Trans = Nothing
+                Else
+                    Trans = Conn.BeginTransaction()
                 End If
             Finally
                 UnlockDB()
@@ -317,6 +325,8 @@ Namespace Database
                 End If
                 If bTransContinue = False Then
                     Trans = Nothing
+                Else
+                    Trans = Conn.BeginTransaction()
                 End If
             Finally
                 UnlockDB()
@@ -1205,8 +1215,8 @@ Namespace Database
             Catch ex As System.Exception
                 'NOP
             Finally
-                'コネクション切る...DBはコネクション数少ないので死なないうちに
-                DBForLock.CnClose()
+                'コネクション切る...DBはコネクション数少ないので死なないうちに（BeginTrans 前は無い）
+                If Not IsNothing(DBForLock) Then DBForLock.CnClose()
 
             End Try
 

@@ -140,6 +140,7 @@ Namespace Reports
             PreForm.ShowDialog()
 
             'インスタンスを破棄する
+            PreForm.Dispose()
             PreForm = Nothing
         End Sub
 

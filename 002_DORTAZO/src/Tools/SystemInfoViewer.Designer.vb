@@ -99,6 +99,7 @@ Partial Class SystemInfoViewer
         Me.TX_PASSWORD.ErrorBackColor = System.Drawing.Color.Red
         Me.TX_PASSWORD.Location = New System.Drawing.Point(108, 157)
         Me.TX_PASSWORD.Name = "TX_PASSWORD"
+        Me.TX_PASSWORD.PasswordChar = Global.Microsoft.VisualBasic.ChrW(42)
         Me.TX_PASSWORD.ReadOnly = True
         Me.TX_PASSWORD.Size = New System.Drawing.Size(234, 19)
         Me.TX_PASSWORD.SQLCode = Nothing

@@ -82,7 +82,8 @@ Namespace Common.App
         Public Sub SetFocus(ByVal myForm As Form, ByVal inActiveCtl As Control, ByVal inKeyValue As Integer)
 
             ' Types whose namespace is C1.Win.C1TrueDBGrid get no Enter handling here, so the grid
-            ' keeps the key. The check is outside the Try, so inActiveCtl must not be Nothing.
+            ' keeps the key. With no active control (the form itself has focus) nothing is done.
+            If inActiveCtl Is Nothing Then Exit Sub
             Select Case inActiveCtl.GetType().Namespace
                 Case "C1.Win.C1TrueDBGrid"
                 Case Else
@@ -276,8 +277,8 @@ Namespace Common.App
         End Sub
 
         Protected Overrides Sub OnClosed(ByVal e As System.EventArgs)
-            ' MyBase.OnClosed is not called here.
             ST2App.GetBaseFrmMgr.CloseForm(Me)
+            MyBase.OnClosed(e)
         End Sub
 
         'フォームでのKeyDownイベント（Enterキー押下でのフォーカス移動）

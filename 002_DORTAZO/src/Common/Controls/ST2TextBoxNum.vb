@@ -216,8 +216,8 @@ Public Class ST2TextBoxNum
                 e.Handled = True
                 Exit Sub
             Else
-                ' A text that already starts with a minus lets the key through unchecked.
-                If Text.IndexOf("-") = 0 Then Exit Sub
+                ' A minus that replaces the selected leading minus is let through unchecked.
+                If Text.IndexOf("-") = 0 And Me.SelectionLength > 0 Then Exit Sub
                 ' A minus anywhere else in the text blocks adding another at the front.
                 If Text.LastIndexOf("-") >= 0 Then
                     MsgBox("マイナス記号は先頭にしか入力できません", MsgBoxStyle.Exclamation)
@@ -251,13 +251,12 @@ Public Class ST2TextBoxNum
                 NumberLength = mDefaultIntegerLength
             End If
             ' Total allowed length, e.g. IntegerLength 5 and 2 decimals give 7. It is compared
-            ' with the full text, including any dot or minus.
+            ' with the full text, including any dot; a minus adds one place.
             NumberLength = NumberLength + Me.DecimalPointLength
             '数値部（整数）
             Dim NumberInt As Integer = 1
             If Me.Text.IndexOf("-") > -1 Then
-                NumberLength = NumberLength - 1
-                NumberInt = NumberInt - 1
+                NumberLength = NumberLength + 1
             End If
 
             'パラメータの追加長をプラスしてチェック

@@ -149,14 +149,14 @@ Public Class ExcelProperty
                 e.Graphics.Clear(Control.DefaultBackColor)
             Case 1
                 ' Hairline previews as a dotted 1 px line. Thin, medium and thick use 1, 3 and 5
-                ' px. Y + 10 is the middle of the 20 px box.
-                e.Graphics.DrawLine(Pen, e.ClipRectangle.X, e.ClipRectangle.Y + 10, e.ClipRectangle.X + PB_Line.Width, e.ClipRectangle.Y + 10)
+                ' px. Y 10 is the middle of the 20 px box.
+                e.Graphics.DrawLine(Pen, 0, 10, PB_Line.Width, 10)
             Case 2
-                e.Graphics.DrawLine(New Pen(Color.Black, 1), e.ClipRectangle.X, e.ClipRectangle.Y + 10, e.ClipRectangle.X + PB_Line.Width, e.ClipRectangle.Y + 10)
+                e.Graphics.DrawLine(New Pen(Color.Black, 1), 0, 10, PB_Line.Width, 10)
             Case 3
-                e.Graphics.DrawLine(New Pen(Color.Black, 3), e.ClipRectangle.X, e.ClipRectangle.Y + 10, e.ClipRectangle.X + PB_Line.Width, e.ClipRectangle.Y + 10)
+                e.Graphics.DrawLine(New Pen(Color.Black, 3), 0, 10, PB_Line.Width, 10)
             Case 4
-                e.Graphics.DrawLine(New Pen(Color.Black, 5), e.ClipRectangle.X, e.ClipRectangle.Y + 10, e.ClipRectangle.X + PB_Line.Width, e.ClipRectangle.Y + 10)
+                e.Graphics.DrawLine(New Pen(Color.Black, 5), 0, 10, PB_Line.Width, 10)
         End Select
         Pen.Dispose()
     End Sub

@@ -495,11 +495,13 @@ Namespace Common.Util
                 toValue = ConvDateStringToWithSlash(toValue)
             End If
 
-            ' Only toValue is checked against the sentinel. Every other value goes through
-            ' DateValue, which throws on a string that is not a date.
+            ' The sentinel is later than any date and equal to itself. Every other value goes
+            ' through DateValue, which throws on a string that is not a date.
             If toValue = DATE_HIGHVALUE Then
+                If fromValue = DATE_HIGHVALUE Then Return 0
                 Return -1
             End If
+            If fromValue = DATE_HIGHVALUE Then Return 1
 
             Dim fromDate As Date
             Dim toDate As Date

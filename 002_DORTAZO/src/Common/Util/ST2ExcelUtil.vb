@@ -324,10 +324,10 @@ Public Class ST2ExcelUtil
 			mBook = mExcel.Workbooks.Add()
 			mExcel.DisplayAlerts = True
 			RaiseEvent OnAfterXlsOpen(Me)
+			aOpenOK = True
 		Catch ex As System.Exception
 			ExcelError(Not IsNothing(mExcel), "MS-Excelを起動できませんでした。" & vbCrLf & "MS-Excelのインストールを確認してください。")
 		End Try
-		aOpenOK = True
 		Return aOpenOK
 	End Function
 	Protected Overridable Sub SetInitDateType(ByVal ArrayCount As Integer, ByRef dtValue() As XlsDataType)
@@ -662,7 +662,7 @@ Public Class ST2ExcelUtil
 
 			If CopyClipBoard() = False Then Exit Function
 
-			RaiseEvent OnBeforePaste(Me, Me.XlsDataColumns.DataSource, mCancel)
+			RaiseEvent OnBeforePaste(Me, Me.XlsDataColumns, mCancel)
 			If mCancel Then Exit Function
 
 			aRet = True
@@ -696,6 +696,9 @@ Public Class ST2ExcelUtil
 							Catch ex1 As IO.IOException
 								MsgBox(ex1.Message)
 								ExcelError(Not IsNothing(mExcel), ex1.Message)
+							Finally
+								' A save that failed puts the original file back in its place.
+								If IO.File.Exists(FileName & "_OLD") AndAlso Not IO.File.Exists(FileName) Then IO.File.Move(FileName & "_OLD", FileName)
 							End Try
 						Else
 							CType(mExcel.ActiveWorkbook, Excel.Workbook).SaveAs(FileName)

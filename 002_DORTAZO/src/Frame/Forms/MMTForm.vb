@@ -193,6 +193,11 @@ Namespace Frame.Forms
                         strSelect = strSelect & " AND "
                     End If
                     strSelect = strSelect & strItem
+                    ' An empty key cell is matched by IS NULL.
+                    If IsDBNull(Columns.Item(strItem).CellValue(iTGRow)) Then
+                        strSelect = strSelect & " IS NULL"
+                        Continue For
+                    End If
                     strSelect = strSelect & " = "
 
                     ' Quoting follows the type of the column's cell value in this row, while the
@@ -201,6 +206,9 @@ Namespace Frame.Forms
                         strSelect = strSelect & "'"
                         strSelect = strSelect & Replace(CStr(grid.Item(iTGRow, strItem)), "'", "''")
                         strSelect = strSelect & "'"
+                    ElseIf TypeName(Columns.Item(strItem).CellValue(iTGRow)) = "Date" Then
+                        ' A date is written as a #...# literal in the invariant form that Select reads.
+                        strSelect = strSelect & "#" & CDate(Columns.Item(strItem).CellValue(iTGRow)).ToString("MM/dd/yyyy HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "#"
                     Else
                         strSelect = strSelect & grid.Item(iTGRow, strItem)
                     End If
@@ -276,6 +284,11 @@ Namespace Frame.Forms
                     strSelect = strSelect & " AND "
                 End If
                 strSelect = strSelect & prmGrid.m_strColumnNames(intCnt)
+                ' A null key value is matched by IS NULL.
+                If IsNothing(objParams(intCnt)) OrElse IsDBNull(objParams(intCnt)) Then
+                    strSelect = strSelect & " IS NULL"
+                    Continue For
+                End If
                 strSelect = strSelect & " = "
 
                 ' Quoting follows the type of the supplied value, so "5" and 5 build different
@@ -284,6 +297,8 @@ Namespace Frame.Forms
                     strSelect = strSelect & "'"
                     strSelect = strSelect & Replace(CStr(objParams(intCnt)), "'", "''")
                     strSelect = strSelect & "'"
+                ElseIf TypeName(objParams(intCnt)) = "Date" Then
+                    strSelect = strSelect & "#" & CDate(objParams(intCnt)).ToString("MM/dd/yyyy HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "#"
                 Else
                     strSelect = strSelect & objParams(intCnt)
                 End If

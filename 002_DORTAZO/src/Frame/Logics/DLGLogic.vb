@@ -111,7 +111,7 @@ Namespace Frame.Logics
         ''' </remarks> 
         ''' <history> 
         ''' </history>
-        Public Property Data() As String
+        Public Overridable Property Data() As String
             Get
                 Return mData
             End Get
@@ -318,7 +318,7 @@ Namespace Frame.Logics
         ''' </remarks> 
         ''' <history> 
         ''' </history>
-        Public Property Data() As String
+        Public Overrides Property Data() As String
             Get
                 Return mData
             End Get
@@ -444,7 +444,7 @@ Namespace Frame.Logics
         ''' </remarks> 
         ''' <history> 
         ''' </history>
-        Public Property Data() As String
+        Public Overrides Property Data() As String
             Get
                 Return mData
             End Get
@@ -510,7 +510,7 @@ Namespace Frame.Logics
         ''' </remarks> 
         ''' <history> 
         ''' </history>
-        Public Property Data() As String
+        Public Overrides Property Data() As String
             Get
                 Return mData
             End Get
@@ -596,9 +596,11 @@ Namespace Frame.Logics
         ''' <history> 
         ''' </history>
         Public Function Field(ByVal sName As String) As CustomFieldItem
-            ' The name is converted with CInt and used as a position; it is not matched against
-            ' FieldName. Text that is not a number throws InvalidCastException.
-            Return (CType(Items(CInt(sName)), CustomFieldItem))
+            ' The first item whose FieldName equals the name, or Nothing.
+            For Each oItem As CustomFieldItem In Items
+                If oItem.FieldName = sName Then Return oItem
+            Next
+            Return Nothing
         End Function
 
         ''' <summary> 

@@ -662,6 +662,7 @@ Namespace Frame.Logics
                 Else
                     CurrentRow = 0
                 End If
+                Return True
             Catch ex As System.Exception
                 MsgBox(ex.Message)
             Finally
@@ -985,6 +986,9 @@ Namespace Frame.Logics
                     bIsChanged = True
                 End If
 
+                '先頭ページも、次・前ページと同じく Rank の条件を持つ
+                If Not bIsChanged Then sCtrlStr &= "Rank <= " & Owner.PagingRowCount.ToString & " AND" & vbCrLf
+
                 s = AddtionalQuery()
 
                 If Owner.GroupingColumns Is Nothing = False Then
@@ -996,10 +1000,8 @@ Namespace Frame.Logics
                     sCtrlStr &= s
                 End If
 
-                If sCtrlStr.Substring(sCtrlStr.Length - 5, 3).ToUpper.Trim = "AND" Then
-                    mSQL_Where = sCtrlStr.Remove(sCtrlStr.LastIndexOf("AND"), 3)
-
-                End If
+                '末尾（GROUP BY があればその前）の AND を除く
+                mSQL_Where = System.Text.RegularExpressions.Regex.Replace(sCtrlStr, "\bAND\s*(?=(\s*GROUP BY .*)?$)", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase Or System.Text.RegularExpressions.RegexOptions.Singleline)
 
                 mSQL = ""
 
@@ -1054,16 +1056,18 @@ Namespace Frame.Logics
                 Dim c As Char
                 For nI = 0 To m_sbLines.Length - 1
                     c = Me.m_sbLines.Chars(nI)
-                    If c.Equals(sAddedSQLLie) Then
-                        m_sbLines.Remove(nI, 1)
+                    '行の先頭から、追加した行（改行まで）と一致すれば、その行を除く
+                    If (nI = 0 OrElse Me.m_sbLines.Chars(nI - 1) = vbLf) AndAlso m_sbLines.ToString(nI, m_sbLines.Length - nI).StartsWith(sAddedSQLLie & vbCrLf) Then
+                        m_sbLines.Remove(nI, (sAddedSQLLie & vbCrLf).Length)
                         Exit For
                     End If
 
                 Next
             End Sub
 
+            'Index 番目（0 から）に追加した行を除く
             Public Sub Remove(ByVal Index As Integer)
-                m_sbLines.Remove(Index, 1)
+                Remove(m_sbLines.ToString().Split(New String() {vbCrLf}, StringSplitOptions.None)(Index))
             End Sub
 
             Public Overrides Function ToString() As String

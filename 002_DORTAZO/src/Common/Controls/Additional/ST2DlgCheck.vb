@@ -201,11 +201,11 @@ Namespace Common.Controls.Additional
             mFieldName = Trim(_strtrimS.Substring(0, _i))
         End Sub
         ''' <summary>
-        ''' Example: "A = 1 AND" loses "AND", then "=" becomes a space, leaving "A   1". The text
-        ''' after the first space, trimmed, is "1".
+        ''' Example: "A = 1 AND" loses its last "AND", then "=" becomes a space, leaving "A   1".
+        ''' The text after the first space, trimmed, is "1".
         ''' </summary>
         Private Sub SetValue(ByVal s As String)
-            s = s.Trim.Replace(mJoint, "")
+            s = System.Text.RegularExpressions.Regex.Replace(s.Trim, "^" & mJoint & "\s|\s" & mJoint & "$", " ")
             s = s.Trim.Replace(mOperand, " ")
 
             Dim _i As Integer
@@ -226,14 +226,14 @@ Namespace Common.Controls.Additional
         End Sub
         Private Sub SetJointValue(ByVal s As String)
             Dim _i As Integer
-            ' Takes the first entry of the JointValues list that occurs anywhere in the text.
-            ' mIsLeftJoin is set when that entry starts the trimmed text. Entries other than AND
-            ' and OR map to tNone, as does finding none.
+            ' Takes the first entry of the JointValues list that stands as a whole word at the start
+            ' or the end of the trimmed text. mIsLeftJoin is set when that entry starts it.
+            ' Finding none gives an empty joint and tNone.
             For _i = 0 To mJointValue.Value.Length - 1
-                If s.IndexOf(mJointValue.Value(_i)) >= 0 Then
+                If System.Text.RegularExpressions.Regex.IsMatch(s.Trim, "^" & mJointValue.Value(_i) & "\s|\s" & mJointValue.Value(_i) & "$") Then
                     mJoint = mJointValue.Value(_i).ToUpper
 
-                    If s.Trim.IndexOf(mJointValue.Value(_i)) = 0 Then
+                    If s.Trim.StartsWith(mJointValue.Value(_i) & " ") Then
                         mIsLeftJoin = True
                     Else
                         mIsLeftJoin = False
@@ -253,6 +253,8 @@ Namespace Common.Controls.Additional
                     Exit For
                 Else
                     mJointType = Frame.Logics.JointType.tNone
+                    mJoint = ""
+                    mIsLeftJoin = False
                 End If
             Next
         End Sub
@@ -279,6 +281,7 @@ Namespace Common.Controls.Additional
                 ' the operand list is tried.
                 If IsNOTISNULLOperand(s) Then
                     mOperandType = Frame.Logics.FindOperandType.NotIsNull
+                    mOperand = "IS NOT NULL"
                     s = s.Replace("IS", " ")
                     s = s.Replace("NULL", " ")
                     s = s.Replace("NOT", " ")
@@ -413,7 +416,7 @@ Namespace Common.Controls.Additional
 
                 Select Case mOperandType
                     Case Frame.Logics.FindOperandType.NotIsNull
-                        mOperand = "NOT IS NULL"
+                        mOperand = "IS NOT NULL"
                         mValue = ""
                     Case Frame.Logics.FindOperandType.IsNull
                         mOperand = "IS NULL"

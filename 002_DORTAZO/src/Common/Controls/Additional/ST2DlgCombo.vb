@@ -55,8 +55,9 @@ Namespace Common.Controls.Additional
 
         Protected Overrides Function GetSQLCode() As String
             If SQLCodeValue Is Nothing Then Return ""
-            If SQLCodeValue.Length > 0 Then
-                ' For example, {"a","b","c"} with DefaultIndex 2 returns "c".
+            If DefaultIndex >= 0 AndAlso DefaultIndex < SQLCodeValue.Length Then
+                ' For example, {"a","b","c"} with DefaultIndex 2 returns "c". No selection (-1)
+                ' gives "".
                 Return SQLCodeValue(DefaultIndex)
             End If
             Return ""

@@ -58,9 +58,9 @@ Namespace Common.Controls.Additional
 
         Protected Overrides Function GetSQLCode() As String
             If SQLCodeValue Is Nothing Then Return ""
-            If SQLCodeValue.Length > 0 Then
+            If DefaultIndex >= 0 AndAlso DefaultIndex < SQLCodeValue.Length Then
                 ' For example, {"a","b","c"} with DefaultIndex 1 returns "b". An unset or empty
-                ' array gives "".
+                ' array, no selection (-1) or an item past its end gives "".
                 Return SQLCodeValue(DefaultIndex)
             End If
             Return ""

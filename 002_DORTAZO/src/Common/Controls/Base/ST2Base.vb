@@ -370,9 +370,9 @@ Namespace Common.Controls.Base
             mOldValue = Value
         End Sub
 
-        Private Sub ST2TextBox_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.GotFocus
-            ' OldValue is captured on every GotFocus, so it holds the text as it was when editing
-            ' began.
+        Private Sub ST2TextBox_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Enter
+            ' OldValue is captured when focus enters the box, not again when its window is
+            ' reactivated, so it holds the text as it was when editing began.
             Call SetOldValue(Me.Text)
         End Sub
 

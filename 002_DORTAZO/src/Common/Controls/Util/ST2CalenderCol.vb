@@ -58,17 +58,17 @@ Namespace Common.Controls.Util
         End Sub
 
         Public Function ToDateStr() As String
-            ToDateStr = MonthCal.Text
+            ToDateStr = MonthCal.SelectionStart.ToString
 
         End Function
 
         Public Function TextWithSlash() As String
-            TextWithSlash = Format(MonthCal.Text, FormatChar)
+            TextWithSlash = Format(MonthCal.SelectionStart, FormatChar)
 
         End Function
 
         Public Function TextWithOutSlash() As String
-            TextWithOutSlash = Format(MonthCal.Text, FormatChar)
+            TextWithOutSlash = Format(MonthCal.SelectionStart, FormatChar)
 
         End Function
 
@@ -86,11 +86,11 @@ Namespace Common.Controls.Util
         End Function
 
         Public Function ToDate() As Date
-            ToDate = MonthCal.TodayDate
+            ToDate = MonthCal.SelectionStart
         End Function
 
         Public Function ToInteger() As Integer
-            ToInteger = Format(MonthCal.Text, "yyyyMMdd")
+            ToInteger = Format(MonthCal.SelectionStart, "yyyyMMdd")
         End Function
 
 
@@ -132,7 +132,7 @@ Namespace Common.Controls.Util
                 Me.Show()
             Catch ex As System.Exception
                 MsgBox(ex.Message)
-                CalenderFormClose(False)
+                CalenderFormClose(True)
 
             End Try
         End Sub
@@ -179,7 +179,7 @@ Namespace Common.Controls.Util
         Private Overloads Sub SetMyStyle(ByVal DoShowCalender As Boolean)
 
             Dim tmpP As Integer
-            Dim R As Rectangle = Screen.GetWorkingArea(P)
+            Dim R As Rectangle
             Dim tmpP1 As Integer
             Dim CurrentSplit As C1.Win.C1TrueDBGrid.Split = mSenderGrid.Splits(mSenderGrid.SplitIndex)
 
@@ -191,6 +191,7 @@ Namespace Common.Controls.Util
                 P.X = 0
                 P.Y = 0
                 P = Me.Owner.PointToScreen(P)
+                R = Screen.GetWorkingArea(P)
                 MonthCal.Top = 0
                 MonthCal.Left = 0
                 MonthCal.Width = 164
@@ -206,9 +207,9 @@ Namespace Common.Controls.Util
 
                 ' Near the bottom edge, the calendar moves up by its own height plus one cell
                 ' height, so it opens above the cell.
-                If Me.Top + Me.Height > R.Height Then Me.Top = P.Y + mSenderGrid.Top + mSenderGrid.RowTop(mSenderGrid.Row) + (mCol.CellTop + mCol.Height) - (Me.Height + mCol.Height)
-                If Me.Left < 0 Then Me.Left = 0
-                If Me.Left + Me.Width > R.Width Then Me.Left = R.Width - Me.Width
+                If Me.Top + Me.Height > R.Bottom Then Me.Top = P.Y + mSenderGrid.Top + mSenderGrid.RowTop(mSenderGrid.Row) + (mCol.CellTop + mCol.Height) - (Me.Height + mCol.Height)
+                If Me.Left < R.Left Then Me.Left = R.Left
+                If Me.Left + Me.Width > R.Right Then Me.Left = R.Right - Me.Width
 
             End If
             mSelfResizing = False
@@ -226,9 +227,10 @@ Namespace Common.Controls.Util
         End Sub
 
         Private Sub evMonCal_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles evMonCal.KeyDown
-            ' Only Enter commits from the keyboard; other keys leave the calendar open.
+            ' Only Enter commits from the keyboard, through the same check rule as a click; other
+            ' keys leave the calendar open.
             If e.KeyCode = Keys.Enter Then
-                CalenderFormClose(False)
+                mMonCal_DateSelected(sender, Nothing)
 
             End If
         End Sub

@@ -70,7 +70,7 @@ Namespace Common.Controls.Util
         End Function
 
         Public Function ToDate() As Date
-            ToDate = MonthCal.TodayDate
+            ToDate = MonthCal.SelectionStart
         End Function
 
         Public Function ToInteger() As Integer
@@ -125,7 +125,7 @@ Namespace Common.Controls.Util
                 Me.Show()
             Catch ex As System.Exception
                 MsgBox(ex.Message)
-                CalenderFormClose(False)
+                CalenderFormClose(True)
             End Try
         End Sub
 
@@ -152,9 +152,8 @@ Namespace Common.Controls.Util
         End Sub
 
         Private Overloads Sub SetMyStyle(ByVal DoShowCalender As Boolean)
-            ' P still holds the previous show's origin. On the first show it is (0,0), so the
-            ' working area comes from the screen at the origin.
-            Dim R As Rectangle = Screen.GetWorkingArea(P)
+            ' The working area is taken from the screen that holds the sender, once P is known.
+            Dim R As Rectangle
             mSelfResizing = True
 
             If DoShowCalender = True Then
@@ -175,6 +174,7 @@ Namespace Common.Controls.Util
                 ' This is the parent's client origin on screen. Adding the sender's Top and Left
                 ' gives the sender's own screen position.
                 P = mSenderCtrl.Parent.PointToScreen(P)
+                R = Screen.GetWorkingArea(P)
 
                 Me.Width = MonthCal.Width
                 Me.Height = MonthCal.Height
@@ -195,10 +195,10 @@ Namespace Common.Controls.Util
 
                 ' If the pop-up would pass the bottom of the working area, it opens above the
                 ' sender instead.
-                If Me.Top + Me.Height > R.Height Then Me.Top = P.Y + mSenderCtrl.Top - Me.Height
+                If Me.Top + Me.Height > R.Bottom Then Me.Top = P.Y + mSenderCtrl.Top - Me.Height
 
-                If Me.Left < 0 Then Me.Left = 0
-                If Me.Left + Me.Width > R.Width Then Me.Left = R.Width - Me.Width
+                If Me.Left < R.Left Then Me.Left = R.Left
+                If Me.Left + Me.Width > R.Right Then Me.Left = R.Right - Me.Width
 
                 MonthCal.Top = 0
                 MonthCal.Left = 0

@@ -110,7 +110,7 @@ Namespace Common.Controls.Util
         ''' </summary>
         ''' <remarks></remarks>
         Protected Overridable Sub SetPosition()
-            Dim FullSize As System.Drawing.Rectangle = System.Windows.Forms.Screen.GetWorkingArea(P)
+            Dim FullSize As System.Drawing.Rectangle
             mSelfResizing = True
             Me.Owner = mSenderCtrl.FindForm 'オーナーフォーム
             If Me.Owner Is Nothing Then
@@ -122,6 +122,8 @@ Namespace Common.Controls.Util
             ' P becomes the screen position of the owner's client origin. It is used when the
             ' popup is flipped above the sender.
             P = evOwnFrm.PointToScreen(P)
+            ' The working area of the screen that holds the owner.
+            FullSize = System.Windows.Forms.Screen.GetWorkingArea(P)
 
             '表示位置
 
@@ -132,16 +134,17 @@ Namespace Common.Controls.Util
             Me.Left = Cursor.Position.X  'マウス位置を左上にして表示
             ' Example: cursor Y 700, sender height 20, popup height 100, working area height 768.
             ' 720 + 100 exceeds 768, so the popup moves above the sender.
-            If Me.Top + Me.Height > FullSize.Height Then
+            If Me.Top + Me.Height > FullSize.Bottom Then
                 '下に余裕がないとき
                 Me.Top = P.Y + mSenderCtrl.Top - Me.Height
             End If
 
-            ' Left is kept between 0 and the working-area width minus the popup width.
-            If Me.Left < 0 Then Me.Left = 0
-            If Me.Left + Me.Width > FullSize.Width Then
+            ' Left is kept between the working area's left edge and its right edge minus the popup
+            ' width.
+            If Me.Left < FullSize.Left Then Me.Left = FullSize.Left
+            If Me.Left + Me.Width > FullSize.Right Then
                 '右に余裕がないとき
-                Me.Left = FullSize.Width - Me.Width
+                Me.Left = FullSize.Right - Me.Width
             End If
             mSelfResizing = False
         End Sub

@@ -221,6 +221,7 @@ Namespace Common.Controls.Util
             Else
                 g.DrawString(mCaption, ButtonFont, dispenalbebrush, mPos.X, mPos.Y)
             End If
+            dispenalbebrush.Dispose()
             ' Base painting comes after, so it can draw over the face and caption.
             MyBase.OnPaint(pe)
         End Sub

@@ -195,6 +195,7 @@ Namespace Common.Controls.Util
             Else
                 g.DrawString(mCaption, ButtonFont, dispenalbebrush, mPos.X, mPos.Y)
             End If
+            dispenalbebrush.Dispose()
 
             ' Base painting runs last, so anything it draws lands on top of the button.
             MyBase.OnPaint(pe)

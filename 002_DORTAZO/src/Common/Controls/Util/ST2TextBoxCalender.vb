@@ -295,7 +295,7 @@ Namespace Common.Controls.Util
             Me.Refresh()
         End Sub
         Private Sub SetMyStyle(ByVal DoShowCalender As Boolean)
-            Dim area As Rectangle = Screen.GetWorkingArea(P)
+            Dim area As Rectangle
             ' The sizes set below fire Resize; the flag keeps that handler from calling back into
             ' this method.
             mSelfResizing = True '呼ばれ過ぎると困るので。
@@ -319,6 +319,7 @@ Namespace Common.Controls.Util
                 ' Screen position of the parent's client origin. Adding Top and Left gives this
                 ' control's screen corner, and the popup opens just below it.
                 P = Me.Parent.PointToScreen(P)
+                area = Screen.GetWorkingArea(P)
                 mFrm.Width = Me.MonthCal.Width + 2
                 mFrm.Height = Me.MonthCal.Height + mBtn.Height + 2
                 mFrm.Top = P.Y + Me.Top + Me.Height
@@ -329,10 +330,10 @@ Namespace Common.Controls.Util
                 ' If the popup would run past the working area, it opens above the control
                 ' instead. For example, with the control at top 900, height 21 and a 1000-high
                 ' area, the popup would span 921 to 1068, so its top becomes 900 - 147 = 753.
-                If mFrm.Top + mFrm.Height > area.Height Then mFrm.Top = P.Y + Me.Top - mFrm.Height
-                If mFrm.Left < 0 Then mFrm.Left = 0
-                ' Shifts the popup left to keep its right edge inside the working area width.
-                If mFrm.Left + mFrm.Width > area.Width Then mFrm.Left = area.Width - mFrm.Width
+                If mFrm.Top + mFrm.Height > area.Bottom Then mFrm.Top = P.Y + Me.Top - mFrm.Height
+                If mFrm.Left < area.Left Then mFrm.Left = area.Left
+                ' Shifts the popup left to keep its right edge inside the working area.
+                If mFrm.Left + mFrm.Width > area.Right Then mFrm.Left = area.Right - mFrm.Width
                 '
                 MonthCal.Top = 0
                 MonthCal.Left = 0
@@ -429,9 +430,10 @@ Namespace Common.Controls.Util
         End Sub
 
         Private Sub evText_BeforeLostFocus(ByVal sender As Object, ByVal OldVal As String, ByVal NewVal As String, ByRef HasError As Boolean) Handles evText.BeforeLostFocus
-            ' Re-raised with the inner box's OldValue and NewValue. A subscriber's HasError is
-            ' stored in mHasError.
-            RaiseEvent BeforeLostFocus(sender, Me.evText.OldValue, Me.evText.NewValue, mHasError)
+            ' Re-raised with the inner box's OldValue and NewValue. A subscriber's HasError goes
+            ' back to the inner box and is kept in mHasError.
+            RaiseEvent BeforeLostFocus(sender, Me.evText.OldValue, Me.evText.NewValue, HasError)
+            mHasError = HasError
 
         End Sub
 

@@ -182,6 +182,7 @@ Namespace Common.Controls.Util
         Public Sub SetDataSource(ByVal Grid As C1.Win.C1TrueDBGrid.C1TrueDBGrid)
 
             'Gridのプロパティによってデータテーブル受け取り方を変更
+            If Grid.DataSource Is Nothing Then Exit Sub
             If Grid.DataSource.GetType Is GetType(System.Data.DataSet) Then
                 mDataObj = CType(Grid.DataSource, DataSet).Tables(Grid.DataMember)
             ElseIf Grid.DataSource.GetType Is GetType(System.Data.DataTable) _
@@ -250,7 +251,9 @@ Namespace Common.Controls.Util
 
         Protected Overrides Sub OnClick(ByVal e As System.EventArgs)
             ' Must run before the null check, so a BeforeClick handler can still provide data.
+            ' Click handlers run after BeforeClick.
             Me.OnBeforeClick(e)
+            MyBase.OnClick(e)
 
             If mXls.DataSource Is Nothing Then
                 Exit Sub

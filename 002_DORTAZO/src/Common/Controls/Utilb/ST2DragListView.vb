@@ -141,12 +141,11 @@ Namespace Common.Controls.Utilb
         ''' <summary>
         ''' Runs on every mouse up, not only after a drag. With mDragItem Nothing, DragToItem
         ''' returns at once, and clearing it keeps a later plain click from repeating the move.
+        ''' The hand cursor of mouse down is put back either way.
         ''' </summary>
         Private Sub St2DragListView_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseUp
             DragToItem(mDragItemIndex, mDragItem, Me, e.X, e.Y)
-            If Not (mDragItem Is Nothing) Then
-                Me.Cursor = Cursors.Default
-            End If
+            Me.Cursor = Cursors.Default
             mDragItem = Nothing
         End Sub
 
