@@ -159,7 +159,7 @@ Namespace Common.Controls.Base
         ''' 編集前の値を返す
         ''' </summary>
         ''' <value></value>
-        ''' <remarks>GotFocusでセットされる</remarks>
+        ''' <remarks>Enter（フォーカスが入ったとき）でセットされる</remarks>
         Public Overridable ReadOnly Property OldValue() As String
             Get
                 Return mOldValue
