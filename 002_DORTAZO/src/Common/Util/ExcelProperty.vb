@@ -152,11 +152,17 @@ Public Class ExcelProperty
                 ' px. Y 10 is the middle of the 20 px box.
                 e.Graphics.DrawLine(Pen, 0, 10, PB_Line.Width, 10)
             Case 2
-                e.Graphics.DrawLine(New Pen(Color.Black, 1), 0, 10, PB_Line.Width, 10)
+                Using LinePen As New Pen(Color.Black, 1)
+                    e.Graphics.DrawLine(LinePen, 0, 10, PB_Line.Width, 10)
+                End Using
             Case 3
-                e.Graphics.DrawLine(New Pen(Color.Black, 3), 0, 10, PB_Line.Width, 10)
+                Using LinePen As New Pen(Color.Black, 3)
+                    e.Graphics.DrawLine(LinePen, 0, 10, PB_Line.Width, 10)
+                End Using
             Case 4
-                e.Graphics.DrawLine(New Pen(Color.Black, 5), 0, 10, PB_Line.Width, 10)
+                Using LinePen As New Pen(Color.Black, 5)
+                    e.Graphics.DrawLine(LinePen, 0, 10, PB_Line.Width, 10)
+                End Using
         End Select
         Pen.Dispose()
     End Sub

@@ -225,6 +225,7 @@ Public Class MAINForm
 
             bIsSucc = True
         Catch oExcept As System.Exception
+            ST2ErrorManager.WriteLog(oExcept)
         End Try
 
         ' メソッドの結果を返却する。

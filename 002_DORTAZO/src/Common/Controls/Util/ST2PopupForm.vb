@@ -207,6 +207,9 @@ Namespace Common.Controls.Util
             If Not evOwnFrm Is Nothing Then
                 evOwnFrm.Focus()
             End If
+            ' The closed popup no longer listens to its owner or sender.
+            evOwnFrm = Nothing
+            evSenderCtrl = Nothing
         End Sub
 
 
