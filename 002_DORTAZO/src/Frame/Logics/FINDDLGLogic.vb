@@ -1013,9 +1013,6 @@ Namespace Frame.Logics
                     s = "SELECT *" & vbCrLf
                     s &= "FROM (" & ReplaceRankOrder(BaseSQL) & vbCrLf & mSQL_InLineWhere & ") DMY " & vbCrLf
                     s &= mSQL_Where
-                    If mSQL_Where.Equals("") Then
-                        s &= "WHERE Rank <= " & Owner.PagingRowCount.ToString
-                    End If
                 End If
 
                 mSQL_ExecutedWhere = s
@@ -1052,17 +1049,9 @@ Namespace Frame.Logics
             End Sub
 
             Public Sub Remove(ByVal sAddedSQLLie As String)
-                Dim nI As Integer
-                Dim c As Char
-                For nI = 0 To m_sbLines.Length - 1
-                    c = Me.m_sbLines.Chars(nI)
-                    '行の先頭から、追加した行（改行まで）と一致すれば、その行を除く
-                    If (nI = 0 OrElse Me.m_sbLines.Chars(nI - 1) = vbLf) AndAlso m_sbLines.ToString(nI, m_sbLines.Length - nI).StartsWith(sAddedSQLLie & vbCrLf) Then
-                        m_sbLines.Remove(nI, (sAddedSQLLie & vbCrLf).Length)
-                        Exit For
-                    End If
-
-                Next
+                '追加した行（改行まで）と一致する最初の行を除く。先頭に改行を補って、行頭からの一致だけを探す
+                Dim nI As Integer = (vbLf & m_sbLines.ToString()).IndexOf(vbLf & sAddedSQLLie & vbCrLf)
+                If nI >= 0 Then m_sbLines.Remove(nI, (sAddedSQLLie & vbCrLf).Length)
             End Sub
 
             'Index 番目（0 から）に追加した行を除く
