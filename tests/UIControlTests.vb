@@ -8,9 +8,9 @@ Public Class UIControlTests
         Using frm As New Form1
             frm.Show()
             Application.DoEvents()
-            Dim button As DrawControls.DrawButton = frm.Controls("Ch04DrawButton1")
+            Dim button As DrawControls.DrawButton = frm.Controls("DrawButton1")
             Dim text As DrawControls.DrawText = frm.Controls("DrawText1")
-            Assert.Equal(3, button.MutilLineText.Length)
+            Assert.Equal(3, button.MultiLineText.Length)
             ' Something other than the background is drawn inside each control.
             Assert.True(HasInk(button, 4, 2))
             Assert.True(HasInk(text, 10, 10))

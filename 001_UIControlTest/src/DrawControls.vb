@@ -7,7 +7,7 @@ Namespace DrawControls
         Inherits Control
 
         Private mMultiLine As Boolean
-        Private mMutilLineText As String() = New String() {}
+        Private mMultiLineText As String() = New String() {}
         Private mMyButtonState As ButtonState = ButtonState.Normal
         Private mTextAlign As ContentAlignment = ContentAlignment.MiddleCenter
 
@@ -21,12 +21,12 @@ Namespace DrawControls
             End Set
         End Property
 
-        Public Property MutilLineText() As String()
+        Public Property MultiLineText() As String()
             Get
-                Return mMutilLineText
+                Return mMultiLineText
             End Get
             Set(ByVal Value As String())
-                mMutilLineText = Value
+                mMultiLineText = Value
                 Invalidate()
             End Set
         End Property
@@ -62,13 +62,13 @@ Namespace DrawControls
                 End If
                 ' 列幅はタブ区切りの各項目のうち最も広い幅
                 Dim colWidth As Single = 0
-                For Each strLine As String In mMutilLineText
+                For Each strLine As String In mMultiLineText
                     For Each strPart As String In strLine.Split(ControlChars.Tab)
                         colWidth = Math.Max(colWidth, e.Graphics.MeasureString(strPart, Font).Width + 4)
                     Next
                 Next
-                For nLine As Integer = 0 To mMutilLineText.Length - 1
-                    Dim strParts() As String = mMutilLineText(nLine).Split(ControlChars.Tab)
+                For nLine As Integer = 0 To mMultiLineText.Length - 1
+                    Dim strParts() As String = mMultiLineText(nLine).Split(ControlChars.Tab)
                     For nCol As Integer = 0 To strParts.Length - 1
                         e.Graphics.DrawString(strParts(nCol), Font, brText, 2 + nCol * colWidth, 2 + nLine * Font.Height)
                     Next

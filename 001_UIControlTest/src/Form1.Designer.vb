@@ -17,30 +17,30 @@ Partial Class Form1
     'メモ: 以下のプロシージャは Windows フォーム デザイナで必要です。
     'Windows フォーム デザイナを使用して変更できます。  
     'コード エディタを使って変更しないでください。
-    Friend WithEvents Ch04DrawButton1 As DrawControls.DrawButton
+    Friend WithEvents DrawButton1 As DrawControls.DrawButton
     Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
     Friend WithEvents DrawText1 As DrawControls.DrawText
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
-        Me.Ch04DrawButton1 = New DrawControls.DrawButton
+        Me.DrawButton1 = New DrawControls.DrawButton
         Me.GroupBox1 = New System.Windows.Forms.GroupBox
         Me.DrawText1 = New DrawControls.DrawText
         Me.Label1 = New System.Windows.Forms.Label
         Me.GroupBox2 = New System.Windows.Forms.GroupBox
         Me.SuspendLayout()
         '
-        'Ch04DrawButton1
+        'DrawButton1
         '
-        Me.Ch04DrawButton1.Location = New System.Drawing.Point(32, 12)
-        Me.Ch04DrawButton1.MultiLine = True
-        Me.Ch04DrawButton1.MutilLineText = New String() {"aaa" & Global.Microsoft.VisualBasic.ChrW(9) & "bbb" & Global.Microsoft.VisualBasic.ChrW(9) & "ccc" & Global.Microsoft.VisualBasic.ChrW(9) & "ddd" & Global.Microsoft.VisualBasic.ChrW(9) & "eee" & Global.Microsoft.VisualBasic.ChrW(9) & "fff", "aaa" & Global.Microsoft.VisualBasic.ChrW(9) & "bbb" & Global.Microsoft.VisualBasic.ChrW(9) & "ccc" & Global.Microsoft.VisualBasic.ChrW(9) & "ddd" & Global.Microsoft.VisualBasic.ChrW(9) & "eee" & Global.Microsoft.VisualBasic.ChrW(9) & "fff", "aaa" & Global.Microsoft.VisualBasic.ChrW(9) & "bbb" & Global.Microsoft.VisualBasic.ChrW(9) & "ccc" & Global.Microsoft.VisualBasic.ChrW(9) & "ddd" & Global.Microsoft.VisualBasic.ChrW(9) & "eee" & Global.Microsoft.VisualBasic.ChrW(9) & "fff"}
-        Me.Ch04DrawButton1.MyButtonState = System.Windows.Forms.ButtonState.Normal
-        Me.Ch04DrawButton1.Name = "Ch04DrawButton1"
-        Me.Ch04DrawButton1.Size = New System.Drawing.Size(92, 32)
-        Me.Ch04DrawButton1.TabIndex = 0
-        Me.Ch04DrawButton1.Text = "DrawwButton1"
-        Me.Ch04DrawButton1.TextAlign = System.Drawing.ContentAlignment.TopLeft
+        Me.DrawButton1.Location = New System.Drawing.Point(32, 12)
+        Me.DrawButton1.MultiLine = True
+        Me.DrawButton1.MultiLineText = New String() {"aaa" & Global.Microsoft.VisualBasic.ChrW(9) & "bbb" & Global.Microsoft.VisualBasic.ChrW(9) & "ccc" & Global.Microsoft.VisualBasic.ChrW(9) & "ddd" & Global.Microsoft.VisualBasic.ChrW(9) & "eee" & Global.Microsoft.VisualBasic.ChrW(9) & "fff", "aaa" & Global.Microsoft.VisualBasic.ChrW(9) & "bbb" & Global.Microsoft.VisualBasic.ChrW(9) & "ccc" & Global.Microsoft.VisualBasic.ChrW(9) & "ddd" & Global.Microsoft.VisualBasic.ChrW(9) & "eee" & Global.Microsoft.VisualBasic.ChrW(9) & "fff", "aaa" & Global.Microsoft.VisualBasic.ChrW(9) & "bbb" & Global.Microsoft.VisualBasic.ChrW(9) & "ccc" & Global.Microsoft.VisualBasic.ChrW(9) & "ddd" & Global.Microsoft.VisualBasic.ChrW(9) & "eee" & Global.Microsoft.VisualBasic.ChrW(9) & "fff"}
+        Me.DrawButton1.MyButtonState = System.Windows.Forms.ButtonState.Normal
+        Me.DrawButton1.Name = "DrawButton1"
+        Me.DrawButton1.Size = New System.Drawing.Size(92, 32)
+        Me.DrawButton1.TabIndex = 0
+        Me.DrawButton1.Text = "DrawwButton1"
+        Me.DrawButton1.TextAlign = System.Drawing.ContentAlignment.TopLeft
         '
         'GroupBox1
         '
@@ -91,7 +91,7 @@ Partial Class Form1
         Me.Controls.Add(Me.DrawText1)
         Me.Controls.Add(Me.Label1)
         Me.Controls.Add(Me.GroupBox1)
-        Me.Controls.Add(Me.Ch04DrawButton1)
+        Me.Controls.Add(Me.DrawButton1)
         Me.Controls.Add(Me.GroupBox2)
         Me.Name = "Form1"
         Me.Text = "Form1"

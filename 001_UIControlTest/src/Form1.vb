@@ -66,55 +66,53 @@ Public Class Form1
 
     Private Sub GroupBox2_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles GroupBox2.Paint
         Dim offset As Int32 = 20
-        ' The Graphics belongs to the paint event, so it is used but not disposed here.
-        Dim myGraphics As System.Drawing.Graphics = e.Graphics
-            Using myBrush As New System.Drawing.SolidBrush(System.Drawing.Color.Red)
-                Dim pointF1 As System.Drawing.PointF = New PointF(0.0F, CType(offset, Single))
-                Dim rectF1 As System.Drawing.RectangleF = New RectangleF(0.0F, 0.0F, CType(GroupBox2.Width(), Single), CType(GroupBox2.Height(), Single))
-                Using aStringFormat As New System.Drawing.StringFormat()
-                    ' Each string moves down by offset: 20, 40, 60, 80, 100, 120.
-                    Dim posY As Int32 = offset
-                    Try
-                        'Stringの描画
-                        myGraphics.DrawString("Drawing DrawString！1", Me.Font, myBrush, pointF1)
-                        posY += offset
-                        rectF1.Y = posY
-                        myGraphics.DrawString("Drawing DrawString！2", Me.Font, myBrush, rectF1)
-                        posY += offset
-                        pointF1.Y = posY
-                        ' With a point, Far alignment makes the text end at X, so this line is
-                        ' right-aligned to the group box width.
-                        pointF1.X = GroupBox2.Width()
-                        aStringFormat.Alignment = StringAlignment.Far
-                        myGraphics.DrawString("Drawing DrawString！3", Me.Font, myBrush, pointF1, aStringFormat)
-                        posY += offset
-                        rectF1.Y = posY
-                        ' A 50 px wide box ending 5 px from the right edge; for width 256 it spans
-                        ' 201 to 251.
-                        rectF1.X = (GroupBox2.Width() - 55)
-                        rectF1.Width = 50.0F
-                        rectF1.Height = 100.0F
-                        ' aStringFormat is reused, so LineAlignment Center set here also applies
-                        ' to string 6.
-                        aStringFormat.Alignment = StringAlignment.Center
-                        aStringFormat.LineAlignment = StringAlignment.Center
-                        myGraphics.DrawString("Drawing DrawString！4", Me.Font, myBrush, rectF1, aStringFormat)
-                        myGraphics.DrawRectangle(System.Drawing.Pens.Black, New Rectangle(CType(rectF1.X, Int32), CType(rectF1.Y, Int32), CType(rectF1.Width, Int32), CType(rectF1.Height, Int32)))
-                        posY += offset
-                        myGraphics.DrawString("Drawing DrawString！5", Me.Font, myBrush, 0.0F, CType(posY, Single))
-                        posY += offset
-                        aStringFormat.Alignment = StringAlignment.Near
-                        aStringFormat.FormatFlags = StringFormatFlags.DirectionVertical
-                        myGraphics.DrawString("Drawing DrawString！6", Me.Font, myBrush, 10, CType(posY, Single), aStringFormat)
+        Using myBrush As New System.Drawing.SolidBrush(System.Drawing.Color.Red)
+            Dim pointF1 As System.Drawing.PointF = New PointF(0.0F, offset)
+            Dim rectF1 As System.Drawing.RectangleF = New RectangleF(0.0F, 0.0F, GroupBox2.Width(), GroupBox2.Height())
+            Using aStringFormat As New System.Drawing.StringFormat()
+                ' Each string moves down by offset: 20, 40, 60, 80, 100, 120.
+                Dim posY As Int32 = offset
+                Try
+                    'Stringの描画
+                    e.Graphics.DrawString("Drawing DrawString！1", Me.Font, myBrush, pointF1)
+                    posY += offset
+                    rectF1.Y = posY
+                    e.Graphics.DrawString("Drawing DrawString！2", Me.Font, myBrush, rectF1)
+                    posY += offset
+                    pointF1.Y = posY
+                    ' With a point, Far alignment makes the text end at X, so this line is
+                    ' right-aligned to the group box width.
+                    pointF1.X = GroupBox2.Width()
+                    aStringFormat.Alignment = StringAlignment.Far
+                    e.Graphics.DrawString("Drawing DrawString！3", Me.Font, myBrush, pointF1, aStringFormat)
+                    posY += offset
+                    rectF1.Y = posY
+                    ' A 50 px wide box ending 5 px from the right edge; for width 256 it spans
+                    ' 201 to 251.
+                    rectF1.X = (GroupBox2.Width() - 55)
+                    rectF1.Width = 50.0F
+                    rectF1.Height = 100.0F
+                    ' aStringFormat is reused, so LineAlignment Center set here also applies
+                    ' to string 6.
+                    aStringFormat.Alignment = StringAlignment.Center
+                    aStringFormat.LineAlignment = StringAlignment.Center
+                    e.Graphics.DrawString("Drawing DrawString！4", Me.Font, myBrush, rectF1, aStringFormat)
+                    e.Graphics.DrawRectangle(System.Drawing.Pens.Black, New Rectangle(CType(rectF1.X, Int32), CType(rectF1.Y, Int32), CType(rectF1.Width, Int32), CType(rectF1.Height, Int32)))
+                    posY += offset
+                    e.Graphics.DrawString("Drawing DrawString！5", Me.Font, myBrush, 0.0F, posY)
+                    posY += offset
+                    aStringFormat.Alignment = StringAlignment.Near
+                    aStringFormat.FormatFlags = StringFormatFlags.DirectionVertical
+                    e.Graphics.DrawString("Drawing DrawString！6", Me.Font, myBrush, 10, posY, aStringFormat)
 
-                    Finally
-                        pointF1 = New System.Drawing.PointF()
-                        rectF1 = New System.Drawing.RectangleF()
+                Finally
+                    pointF1 = New System.Drawing.PointF()
+                    rectF1 = New System.Drawing.RectangleF()
 
-                    End Try
+                End Try
 
-                End Using
             End Using
+        End Using
     End Sub
 
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
