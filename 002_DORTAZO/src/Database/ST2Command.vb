@@ -21,7 +21,7 @@ Namespace Database
             Dim cmd As System.Data.IDbCommand = CType(cnConnection.GetObject(), System.Data.IDbConnection).CreateCommand
             cmd.CommandText = strCmdText
 
-            Me.m_objST2DBSomething = cmd
+            Me.m_objDBObject = cmd
 
             ' The transaction must come from the same connection, or the provider rejects the
             ' command when it runs.
@@ -29,7 +29,7 @@ Namespace Database
                 cmd.Transaction = trsTransaction.GetObject()
             End If
 
-            Select Case TypeName(Me.m_objST2DBSomething)
+            Select Case TypeName(Me.m_objDBObject)
                 Case "OleDbCommand"
                     Me.m_DbType = DBType.OLEDB
                 Case "OracleCommand"
@@ -48,16 +48,16 @@ Namespace Database
         Public Sub New(ByVal cmd As System.Data.IDbCommand)
             Select Case TypeName(cmd)
                 Case "OleDbCommand"
-                    Me.m_objST2DBSomething = cmd
+                    Me.m_objDBObject = cmd
                     Me.m_DbType = DBType.OLEDB
                 Case "OracleCommand"
-                    Me.m_objST2DBSomething = cmd
+                    Me.m_objDBObject = cmd
                     Me.m_DbType = DBType.ORACLE
                 Case "SqlCommand"
-                    Me.m_objST2DBSomething = cmd
+                    Me.m_objDBObject = cmd
                     Me.m_DbType = DBType.SQLSERVER
                 Case "OdbcCommand"
-                    Me.m_objST2DBSomething = cmd
+                    Me.m_objDBObject = cmd
                     Me.m_DbType = DBType.ODBC
             End Select
         End Sub
@@ -66,15 +66,15 @@ Namespace Database
         ''' Releases only the command. The connection stays open and remains the caller's to close.
         ''' </summary>
         Public Sub Dispose()
-            CType(Me.m_objST2DBSomething, System.Data.IDbCommand).Dispose()
+            CType(Me.m_objDBObject, System.Data.IDbCommand).Dispose()
         End Sub
 
         Public Function ExecuteNonQuery() As Integer
-            Return CType(Me.m_objST2DBSomething, System.Data.IDbCommand).ExecuteNonQuery
+            Return CType(Me.m_objDBObject, System.Data.IDbCommand).ExecuteNonQuery
         End Function
 
         Public Function ExecuteScalar() As Object
-            Return CType(Me.m_objST2DBSomething, System.Data.IDbCommand).ExecuteScalar
+            Return CType(Me.m_objDBObject, System.Data.IDbCommand).ExecuteScalar
         End Function
 
         ''' <summary>
@@ -82,26 +82,26 @@ Namespace Database
         ''' makes closing the reader also close the connection.
         ''' </summary>
         Public Function ExecuteReader(Optional ByVal cmdbhv As System.Data.CommandBehavior = CommandBehavior.Default) As System.Data.IDataReader
-            Return CType(Me.m_objST2DBSomething, System.Data.IDbCommand).ExecuteReader(cmdbhv)
+            Return CType(Me.m_objDBObject, System.Data.IDbCommand).ExecuteReader(cmdbhv)
         End Function
 
         ''' <summary>
         ''' Throws InvalidCastException when the command belongs to another provider.
         ''' </summary>
         Public Function GetObjectAsOleDB() As System.Data.OleDb.OleDbCommand
-            Return CType(Me.m_objST2DBSomething, System.Data.OleDb.OleDbCommand)
+            Return CType(Me.m_objDBObject, System.Data.OleDb.OleDbCommand)
         End Function
 
         Public Function GetObjectAsOracle() As System.Data.OracleClient.OracleCommand
-            Return CType(Me.m_objST2DBSomething, System.Data.OracleClient.OracleCommand)
+            Return CType(Me.m_objDBObject, System.Data.OracleClient.OracleCommand)
         End Function
 
         Public Function GetObjectAsSql() As System.Data.SqlClient.SqlCommand
-            Return CType(Me.m_objST2DBSomething, System.Data.SqlClient.SqlCommand)
+            Return CType(Me.m_objDBObject, System.Data.SqlClient.SqlCommand)
         End Function
 
         Public Function GetObjectAsOdbc() As System.Data.Odbc.OdbcCommand
-            Return CType(Me.m_objST2DBSomething, System.Data.Odbc.OdbcCommand)
+            Return CType(Me.m_objDBObject, System.Data.Odbc.OdbcCommand)
         End Function
 
     End Class

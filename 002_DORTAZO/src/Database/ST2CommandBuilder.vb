@@ -19,16 +19,16 @@ Namespace Database
         Public Sub New(ByVal da As ST2DataAdapter)
             Select Case TypeName(da.GetObject)
                 Case "OleDbDataAdapter"
-                    Me.m_objST2DBSomething = New System.Data.OleDb.OleDbCommandBuilder(CType(da.GetObject(), System.Data.OleDb.OleDbDataAdapter))
+                    Me.m_objDBObject = New System.Data.OleDb.OleDbCommandBuilder(CType(da.GetObject(), System.Data.OleDb.OleDbDataAdapter))
                     Me.m_DbType = DBType.OLEDB
                 Case "OracleDataAdapter"
-                    Me.m_objST2DBSomething = New System.Data.OracleClient.OracleCommandBuilder(CType(da.GetObject(), System.Data.OracleClient.OracleDataAdapter))
+                    Me.m_objDBObject = New System.Data.OracleClient.OracleCommandBuilder(CType(da.GetObject(), System.Data.OracleClient.OracleDataAdapter))
                     Me.m_DbType = DBType.ORACLE
                 Case "SqlDataAdapter"
-                    Me.m_objST2DBSomething = New System.Data.SqlClient.SqlCommandBuilder(CType(da.GetObject(), System.Data.SqlClient.SqlDataAdapter))
+                    Me.m_objDBObject = New System.Data.SqlClient.SqlCommandBuilder(CType(da.GetObject(), System.Data.SqlClient.SqlDataAdapter))
                     Me.m_DbType = DBType.SQLSERVER
                 Case "OdbcDataAdapter"
-                    Me.m_objST2DBSomething = New System.Data.Odbc.OdbcCommandBuilder(CType(da.GetObject(), System.Data.Odbc.OdbcDataAdapter))
+                    Me.m_objDBObject = New System.Data.Odbc.OdbcCommandBuilder(CType(da.GetObject(), System.Data.Odbc.OdbcDataAdapter))
                     Me.m_DbType = DBType.ODBC
             End Select
         End Sub
@@ -40,21 +40,21 @@ Namespace Database
         Public Function GetInsertCommand() As ST2Command
             Dim prmCmd As ST2Command = Nothing
 
-            If IsNothing(Me.m_objST2DBSomething) Then
+            If IsNothing(Me.m_objDBObject) Then
                 Return prmCmd
             End If
 
             ' These names must match the builder classes created in the constructor. A builder
             ' whose name is not listed gives Nothing.
-            Select Case TypeName(Me.m_objST2DBSomething)
+            Select Case TypeName(Me.m_objDBObject)
                 Case "OleDbCommandBuilder"
-                    prmCmd = New ST2Command(CType(Me.m_objST2DBSomething, OleDbCommandBuilder).GetInsertCommand)
+                    prmCmd = New ST2Command(CType(Me.m_objDBObject, OleDbCommandBuilder).GetInsertCommand)
                 Case "OracleCommandBuilder"
-                    prmCmd = New ST2Command(CType(Me.m_objST2DBSomething, System.Data.OracleClient.OracleCommandBuilder).GetInsertCommand)
+                    prmCmd = New ST2Command(CType(Me.m_objDBObject, System.Data.OracleClient.OracleCommandBuilder).GetInsertCommand)
                 Case "SqlCommandBuilder"
-                    prmCmd = New ST2Command(CType(Me.m_objST2DBSomething, System.Data.SqlClient.SqlCommandBuilder).GetInsertCommand)
+                    prmCmd = New ST2Command(CType(Me.m_objDBObject, System.Data.SqlClient.SqlCommandBuilder).GetInsertCommand)
                 Case "OdbcCommandBuilder"
-                    prmCmd = New ST2Command(CType(Me.m_objST2DBSomething, System.Data.Odbc.OdbcCommandBuilder).GetInsertCommand)
+                    prmCmd = New ST2Command(CType(Me.m_objDBObject, System.Data.Odbc.OdbcCommandBuilder).GetInsertCommand)
             End Select
 
             Return prmCmd
@@ -66,19 +66,19 @@ Namespace Database
         Public Function GetUpdateCommand() As ST2Command
             Dim prmCmd As ST2Command = Nothing
 
-            If IsNothing(Me.m_objST2DBSomething) Then
+            If IsNothing(Me.m_objDBObject) Then
                 Return prmCmd
             End If
 
-            Select Case TypeName(Me.m_objST2DBSomething)
+            Select Case TypeName(Me.m_objDBObject)
                 Case "OleDbCommandBuilder"
-                    prmCmd = New ST2Command(CType(Me.m_objST2DBSomething, OleDbCommandBuilder).GetUpdateCommand)
+                    prmCmd = New ST2Command(CType(Me.m_objDBObject, OleDbCommandBuilder).GetUpdateCommand)
                 Case "OracleCommandBuilder"
-                    prmCmd = New ST2Command(CType(Me.m_objST2DBSomething, System.Data.OracleClient.OracleCommandBuilder).GetUpdateCommand)
+                    prmCmd = New ST2Command(CType(Me.m_objDBObject, System.Data.OracleClient.OracleCommandBuilder).GetUpdateCommand)
                 Case "SqlCommandBuilder"
-                    prmCmd = New ST2Command(CType(Me.m_objST2DBSomething, System.Data.SqlClient.SqlCommandBuilder).GetUpdateCommand)
+                    prmCmd = New ST2Command(CType(Me.m_objDBObject, System.Data.SqlClient.SqlCommandBuilder).GetUpdateCommand)
                 Case "OdbcCommandBuilder"
-                    prmCmd = New ST2Command(CType(Me.m_objST2DBSomething, System.Data.Odbc.OdbcCommandBuilder).GetUpdateCommand)
+                    prmCmd = New ST2Command(CType(Me.m_objDBObject, System.Data.Odbc.OdbcCommandBuilder).GetUpdateCommand)
             End Select
 
             Return prmCmd
@@ -90,19 +90,19 @@ Namespace Database
         Public Function GetDeleteCommand() As ST2Command
             Dim prmCmd As ST2Command = Nothing
 
-            If IsNothing(Me.m_objST2DBSomething) Then
+            If IsNothing(Me.m_objDBObject) Then
                 Return prmCmd
             End If
 
-            Select Case TypeName(Me.m_objST2DBSomething)
+            Select Case TypeName(Me.m_objDBObject)
                 Case "OleDbCommandBuilder"
-                    prmCmd = New ST2Command(CType(Me.m_objST2DBSomething, OleDbCommandBuilder).GetDeleteCommand)
+                    prmCmd = New ST2Command(CType(Me.m_objDBObject, OleDbCommandBuilder).GetDeleteCommand)
                 Case "OracleCommandBuilder"
-                    prmCmd = New ST2Command(CType(Me.m_objST2DBSomething, System.Data.OracleClient.OracleCommandBuilder).GetDeleteCommand)
+                    prmCmd = New ST2Command(CType(Me.m_objDBObject, System.Data.OracleClient.OracleCommandBuilder).GetDeleteCommand)
                 Case "SqlCommandBuilder"
-                    prmCmd = New ST2Command(CType(Me.m_objST2DBSomething, System.Data.SqlClient.SqlCommandBuilder).GetDeleteCommand)
+                    prmCmd = New ST2Command(CType(Me.m_objDBObject, System.Data.SqlClient.SqlCommandBuilder).GetDeleteCommand)
                 Case "OdbcCommandBuilder"
-                    prmCmd = New ST2Command(CType(Me.m_objST2DBSomething, System.Data.Odbc.OdbcCommandBuilder).GetDeleteCommand)
+                    prmCmd = New ST2Command(CType(Me.m_objDBObject, System.Data.Odbc.OdbcCommandBuilder).GetDeleteCommand)
             End Select
 
             Return prmCmd
@@ -115,19 +115,19 @@ Namespace Database
             Get
                 Dim da As ST2DataAdapter = Nothing
 
-                If IsNothing(Me.m_objST2DBSomething) Then
+                If IsNothing(Me.m_objDBObject) Then
                     Return da
                 End If
 
-                Select Case TypeName(Me.m_objST2DBSomething)
+                Select Case TypeName(Me.m_objDBObject)
                     Case "OleDbCommandBuilder"
-                        da = New ST2DataAdapter(CType(Me.m_objST2DBSomething, OleDbCommandBuilder).DataAdapter)
+                        da = New ST2DataAdapter(CType(Me.m_objDBObject, OleDbCommandBuilder).DataAdapter)
                     Case "OracleCommandBuilder"
-                        da = New ST2DataAdapter(CType(Me.m_objST2DBSomething, System.Data.OracleClient.OracleCommandBuilder).DataAdapter)
+                        da = New ST2DataAdapter(CType(Me.m_objDBObject, System.Data.OracleClient.OracleCommandBuilder).DataAdapter)
                     Case "SqlCommandBuilder"
-                        da = New ST2DataAdapter(CType(Me.m_objST2DBSomething, System.Data.SqlClient.SqlCommandBuilder).DataAdapter)
+                        da = New ST2DataAdapter(CType(Me.m_objDBObject, System.Data.SqlClient.SqlCommandBuilder).DataAdapter)
                     Case "OdbcCommandBuilder"
-                        da = New ST2DataAdapter(CType(Me.m_objST2DBSomething, System.Data.Odbc.OdbcCommandBuilder).DataAdapter)
+                        da = New ST2DataAdapter(CType(Me.m_objDBObject, System.Data.Odbc.OdbcCommandBuilder).DataAdapter)
                 End Select
 
                 Return da
@@ -135,19 +135,19 @@ Namespace Database
 
             Set(ByVal Value As ST2DataAdapter)
 
-                If IsNothing(Me.m_objST2DBSomething) Then
+                If IsNothing(Me.m_objDBObject) Then
                     Exit Property
                 End If
 
-                Select Case TypeName(Me.m_objST2DBSomething)
+                Select Case TypeName(Me.m_objDBObject)
                     Case "OleDbCommandBuilder"
-                        CType(Me.m_objST2DBSomething, OleDbCommandBuilder).DataAdapter = Value.GetObject
+                        CType(Me.m_objDBObject, OleDbCommandBuilder).DataAdapter = Value.GetObject
                     Case "OracleCommandBuilder"
-                        CType(Me.m_objST2DBSomething, System.Data.OracleClient.OracleCommandBuilder).DataAdapter = Value.GetObject
+                        CType(Me.m_objDBObject, System.Data.OracleClient.OracleCommandBuilder).DataAdapter = Value.GetObject
                     Case "SqlCommandBuilder"
-                        CType(Me.m_objST2DBSomething, System.Data.SqlClient.SqlCommandBuilder).DataAdapter = Value.GetObject
+                        CType(Me.m_objDBObject, System.Data.SqlClient.SqlCommandBuilder).DataAdapter = Value.GetObject
                     Case "OdbcCommandBuilder"
-                        CType(Me.m_objST2DBSomething, System.Data.Odbc.OdbcCommandBuilder).DataAdapter = Value.GetObject
+                        CType(Me.m_objDBObject, System.Data.Odbc.OdbcCommandBuilder).DataAdapter = Value.GetObject
                 End Select
             End Set
         End Property
@@ -164,44 +164,44 @@ Namespace Database
                 Case DBType.OLEDB
                     ' Each Get call may generate the command on first use, which needs the
                     ' adapter's SelectCommand and its connection.
-                    If Not CType(Me.m_objST2DBSomething, OleDbCommandBuilder).GetUpdateCommand Is Nothing Then
-                        CType(Me.m_objST2DBSomething, OleDbCommandBuilder).GetUpdateCommand.Transaction = trsTransaction.GetObject
+                    If Not CType(Me.m_objDBObject, OleDbCommandBuilder).GetUpdateCommand Is Nothing Then
+                        CType(Me.m_objDBObject, OleDbCommandBuilder).GetUpdateCommand.Transaction = trsTransaction.GetObject
                     End If
-                    If Not CType(Me.m_objST2DBSomething, OleDbCommandBuilder).GetInsertCommand Is Nothing Then
-                        CType(Me.m_objST2DBSomething, OleDbCommandBuilder).GetInsertCommand.Transaction = trsTransaction.GetObject
+                    If Not CType(Me.m_objDBObject, OleDbCommandBuilder).GetInsertCommand Is Nothing Then
+                        CType(Me.m_objDBObject, OleDbCommandBuilder).GetInsertCommand.Transaction = trsTransaction.GetObject
                     End If
-                    If Not CType(Me.m_objST2DBSomething, OleDbCommandBuilder).GetDeleteCommand Is Nothing Then
-                        CType(Me.m_objST2DBSomething, OleDbCommandBuilder).GetDeleteCommand.Transaction = trsTransaction.GetObject
+                    If Not CType(Me.m_objDBObject, OleDbCommandBuilder).GetDeleteCommand Is Nothing Then
+                        CType(Me.m_objDBObject, OleDbCommandBuilder).GetDeleteCommand.Transaction = trsTransaction.GetObject
                     End If
                 Case DBType.ORACLE
-                    If Not CType(Me.m_objST2DBSomething, System.Data.OracleClient.OracleCommandBuilder).GetUpdateCommand Is Nothing Then
-                        CType(Me.m_objST2DBSomething, System.Data.OracleClient.OracleCommandBuilder).GetUpdateCommand.Transaction = trsTransaction.GetObject
+                    If Not CType(Me.m_objDBObject, System.Data.OracleClient.OracleCommandBuilder).GetUpdateCommand Is Nothing Then
+                        CType(Me.m_objDBObject, System.Data.OracleClient.OracleCommandBuilder).GetUpdateCommand.Transaction = trsTransaction.GetObject
                     End If
-                    If Not CType(Me.m_objST2DBSomething, System.Data.OracleClient.OracleCommandBuilder).GetInsertCommand Is Nothing Then
-                        CType(Me.m_objST2DBSomething, System.Data.OracleClient.OracleCommandBuilder).GetInsertCommand.Transaction = trsTransaction.GetObject
+                    If Not CType(Me.m_objDBObject, System.Data.OracleClient.OracleCommandBuilder).GetInsertCommand Is Nothing Then
+                        CType(Me.m_objDBObject, System.Data.OracleClient.OracleCommandBuilder).GetInsertCommand.Transaction = trsTransaction.GetObject
                     End If
-                    If Not CType(Me.m_objST2DBSomething, System.Data.OracleClient.OracleCommandBuilder).GetDeleteCommand Is Nothing Then
-                        CType(Me.m_objST2DBSomething, System.Data.OracleClient.OracleCommandBuilder).GetDeleteCommand.Transaction = trsTransaction.GetObject
+                    If Not CType(Me.m_objDBObject, System.Data.OracleClient.OracleCommandBuilder).GetDeleteCommand Is Nothing Then
+                        CType(Me.m_objDBObject, System.Data.OracleClient.OracleCommandBuilder).GetDeleteCommand.Transaction = trsTransaction.GetObject
                     End If
                 Case DBType.SQLSERVER
-                    If Not CType(Me.m_objST2DBSomething, System.Data.SqlClient.SqlCommandBuilder).GetUpdateCommand Is Nothing Then
-                        CType(Me.m_objST2DBSomething, System.Data.SqlClient.SqlCommandBuilder).GetUpdateCommand.Transaction = trsTransaction.GetObject
+                    If Not CType(Me.m_objDBObject, System.Data.SqlClient.SqlCommandBuilder).GetUpdateCommand Is Nothing Then
+                        CType(Me.m_objDBObject, System.Data.SqlClient.SqlCommandBuilder).GetUpdateCommand.Transaction = trsTransaction.GetObject
                     End If
-                    If Not CType(Me.m_objST2DBSomething, System.Data.SqlClient.SqlCommandBuilder).GetInsertCommand Is Nothing Then
-                        CType(Me.m_objST2DBSomething, System.Data.SqlClient.SqlCommandBuilder).GetInsertCommand.Transaction = trsTransaction.GetObject
+                    If Not CType(Me.m_objDBObject, System.Data.SqlClient.SqlCommandBuilder).GetInsertCommand Is Nothing Then
+                        CType(Me.m_objDBObject, System.Data.SqlClient.SqlCommandBuilder).GetInsertCommand.Transaction = trsTransaction.GetObject
                     End If
-                    If Not CType(Me.m_objST2DBSomething, System.Data.SqlClient.SqlCommandBuilder).GetDeleteCommand Is Nothing Then
-                        CType(Me.m_objST2DBSomething, System.Data.SqlClient.SqlCommandBuilder).GetDeleteCommand.Transaction = trsTransaction.GetObject
+                    If Not CType(Me.m_objDBObject, System.Data.SqlClient.SqlCommandBuilder).GetDeleteCommand Is Nothing Then
+                        CType(Me.m_objDBObject, System.Data.SqlClient.SqlCommandBuilder).GetDeleteCommand.Transaction = trsTransaction.GetObject
                     End If
                 Case DBType.ODBC
-                    If Not CType(Me.m_objST2DBSomething, System.Data.Odbc.OdbcCommandBuilder).GetUpdateCommand Is Nothing Then
-                        CType(Me.m_objST2DBSomething, System.Data.Odbc.OdbcCommandBuilder).GetUpdateCommand.Transaction = trsTransaction.GetObject
+                    If Not CType(Me.m_objDBObject, System.Data.Odbc.OdbcCommandBuilder).GetUpdateCommand Is Nothing Then
+                        CType(Me.m_objDBObject, System.Data.Odbc.OdbcCommandBuilder).GetUpdateCommand.Transaction = trsTransaction.GetObject
                     End If
-                    If Not CType(Me.m_objST2DBSomething, System.Data.Odbc.OdbcCommandBuilder).GetInsertCommand Is Nothing Then
-                        CType(Me.m_objST2DBSomething, System.Data.Odbc.OdbcCommandBuilder).GetInsertCommand.Transaction = trsTransaction.GetObject
+                    If Not CType(Me.m_objDBObject, System.Data.Odbc.OdbcCommandBuilder).GetInsertCommand Is Nothing Then
+                        CType(Me.m_objDBObject, System.Data.Odbc.OdbcCommandBuilder).GetInsertCommand.Transaction = trsTransaction.GetObject
                     End If
-                    If Not CType(Me.m_objST2DBSomething, System.Data.Odbc.OdbcCommandBuilder).GetDeleteCommand Is Nothing Then
-                        CType(Me.m_objST2DBSomething, System.Data.Odbc.OdbcCommandBuilder).GetDeleteCommand.Transaction = trsTransaction.GetObject
+                    If Not CType(Me.m_objDBObject, System.Data.Odbc.OdbcCommandBuilder).GetDeleteCommand Is Nothing Then
+                        CType(Me.m_objDBObject, System.Data.Odbc.OdbcCommandBuilder).GetDeleteCommand.Transaction = trsTransaction.GetObject
                     End If
             End Select
         End Sub
@@ -211,19 +211,19 @@ Namespace Database
         ''' Nothing when no builder was created.
         ''' </summary>
         Public Function GetObjectAsOleDB() As System.Data.OleDb.OleDbCommandBuilder
-            Return CType(Me.m_objST2DBSomething, System.Data.OleDb.OleDbCommandBuilder)
+            Return CType(Me.m_objDBObject, System.Data.OleDb.OleDbCommandBuilder)
         End Function
 
         Public Function GetObjectAsOracle() As System.Data.OracleClient.OracleCommandBuilder
-            Return CType(Me.m_objST2DBSomething, System.Data.OracleClient.OracleCommandBuilder)
+            Return CType(Me.m_objDBObject, System.Data.OracleClient.OracleCommandBuilder)
         End Function
 
         Public Function GetObjectAsSql() As System.Data.SqlClient.SqlCommandBuilder
-            Return CType(Me.m_objST2DBSomething, System.Data.SqlClient.SqlCommandBuilder)
+            Return CType(Me.m_objDBObject, System.Data.SqlClient.SqlCommandBuilder)
         End Function
 
         Public Function GetObjectAsOdbc() As System.Data.Odbc.OdbcCommandBuilder
-            Return CType(Me.m_objST2DBSomething, System.Data.Odbc.OdbcCommandBuilder)
+            Return CType(Me.m_objDBObject, System.Data.Odbc.OdbcCommandBuilder)
         End Function
 
     End Class

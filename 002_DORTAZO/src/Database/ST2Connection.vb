@@ -17,38 +17,38 @@ Namespace Database
         ''' A type outside the four cases leaves the connection unset. Open and Close then do
         ''' nothing, BeginTransaction returns Nothing and State returns the default value.
         ''' </summary>
-        Public Sub New(ByVal type As DBType, ByVal m_strConnection As String)
+        Public Sub New(ByVal type As DBType, ByVal strConnection As String)
 
             Select Case type
                 Case DBType.OLEDB
-                    Me.m_objST2DBSomething = New System.Data.OleDb.OleDbConnection(m_strConnection)
+                    Me.m_objDBObject = New System.Data.OleDb.OleDbConnection(strConnection)
                     Me.m_DbType = type
                 Case DBType.ORACLE
-                    Me.m_objST2DBSomething = New System.Data.OracleClient.OracleConnection(m_strConnection)
+                    Me.m_objDBObject = New System.Data.OracleClient.OracleConnection(strConnection)
                     Me.m_DbType = type
                 Case DBType.SQLSERVER
-                    Me.m_objST2DBSomething = New System.Data.SqlClient.SqlConnection(m_strConnection)
+                    Me.m_objDBObject = New System.Data.SqlClient.SqlConnection(strConnection)
                     Me.m_DbType = type
                 Case DBType.ODBC
-                    Me.m_objST2DBSomething = New System.Data.Odbc.OdbcConnection(m_strConnection)
+                    Me.m_objDBObject = New System.Data.Odbc.OdbcConnection(strConnection)
                     Me.m_DbType = type
             End Select
 
         End Sub
 
-        Public Sub New(ByVal IDbConnection As System.Data.IDbConnection)
-            Select Case TypeName(IDbConnection)
+        Public Sub New(ByVal connection As System.Data.IDbConnection)
+            Select Case TypeName(connection)
                 Case "OleDbConnection"
-                    Me.m_objST2DBSomething = IDbConnection
+                    Me.m_objDBObject = connection
                     Me.m_DbType = DBType.OLEDB
                 Case "OracleConnection"
-                    Me.m_objST2DBSomething = IDbConnection
+                    Me.m_objDBObject = connection
                     Me.m_DbType = DBType.ORACLE
                 Case "SqlConnection"
-                    Me.m_objST2DBSomething = IDbConnection
+                    Me.m_objDBObject = connection
                     Me.m_DbType = DBType.SQLSERVER
                 Case "OdbcConnection"
-                    Me.m_objST2DBSomething = IDbConnection
+                    Me.m_objDBObject = connection
                     Me.m_DbType = DBType.ODBC
             End Select
 
@@ -58,18 +58,18 @@ Namespace Database
         ''' Does nothing when no connection was created.
         ''' </summary>
         Public Sub Open()
-            If IsNothing(Me.m_objST2DBSomething) Then
+            If IsNothing(Me.m_objDBObject) Then
                 Exit Sub
             Else
-                CType(Me.m_objST2DBSomething, System.Data.IDbConnection).Open()
+                CType(Me.m_objDBObject, System.Data.IDbConnection).Open()
             End If
         End Sub
 
         Public Sub Close()
-            If IsNothing(Me.m_objST2DBSomething) Then
+            If IsNothing(Me.m_objDBObject) Then
                 Exit Sub
             Else
-                CType(Me.m_objST2DBSomething, System.Data.IDbConnection).Close()
+                CType(Me.m_objDBObject, System.Data.IDbConnection).Close()
             End If
         End Sub
 
@@ -80,10 +80,10 @@ Namespace Database
         Public Function BeginTransaction() As ST2Transaction
             Dim prmTrs As ST2Transaction = Nothing
 
-            If IsNothing(Me.m_objST2DBSomething) Then
+            If IsNothing(Me.m_objDBObject) Then
                 Return prmTrs
             Else
-                prmTrs = New ST2Transaction(CType(Me.m_objST2DBSomething, System.Data.IDbConnection).BeginTransaction)
+                prmTrs = New ST2Transaction(CType(Me.m_objDBObject, System.Data.IDbConnection).BeginTransaction)
             End If
 
             Return prmTrs
@@ -95,20 +95,20 @@ Namespace Database
         Public Function State() As System.Data.ConnectionState
             Dim prmConnectionState As System.Data.ConnectionState
 
-            If IsNothing(Me.m_objST2DBSomething) Then
+            If IsNothing(Me.m_objDBObject) Then
                 Return prmConnectionState
             Else
-                prmConnectionState = CType(Me.m_objST2DBSomething, System.Data.IDbConnection).State
+                prmConnectionState = CType(Me.m_objDBObject, System.Data.IDbConnection).State
             End If
 
             Return prmConnectionState
         End Function
         Public Function Database() As String
             Dim strName As String
-            If IsNothing(Me.m_objST2DBSomething) Then
+            If IsNothing(Me.m_objDBObject) Then
                 Return strName
             Else
-                strName = CType(Me.m_objST2DBSomething, System.Data.IDbConnection).Database
+                strName = CType(Me.m_objDBObject, System.Data.IDbConnection).Database
             End If
 
             Return strName
@@ -121,26 +121,26 @@ Namespace Database
         ''' </summary>
         Public Function CreateCommand(ByVal strSQL As String) As ST2Command
             Dim prmCmd As ST2Command = Nothing
-            prmCmd = New ST2Command(CType(Me.m_objST2DBSomething, System.Data.IDbConnection).CreateCommand)
+            prmCmd = New ST2Command(CType(Me.m_objDBObject, System.Data.IDbConnection).CreateCommand)
             CType(prmCmd.GetObject(), System.Data.IDbCommand).CommandText = strSQL
             Return prmCmd
         End Function
 
 
         Public Function GetObjectAsOleDB() As System.Data.OleDb.OleDbConnection
-            Return CType(Me.m_objST2DBSomething, System.Data.OleDb.OleDbConnection)
+            Return CType(Me.m_objDBObject, System.Data.OleDb.OleDbConnection)
         End Function
 
         Public Function GetObjectAsOracle() As System.Data.OracleClient.OracleConnection
-            Return CType(Me.m_objST2DBSomething, System.Data.OracleClient.OracleConnection)
+            Return CType(Me.m_objDBObject, System.Data.OracleClient.OracleConnection)
         End Function
 
         Public Function GetObjectAsSql() As System.Data.SqlClient.SqlConnection
-            Return CType(Me.m_objST2DBSomething, System.Data.SqlClient.SqlConnection)
+            Return CType(Me.m_objDBObject, System.Data.SqlClient.SqlConnection)
         End Function
 
         Public Function GetObjectAsOdbc() As System.Data.Odbc.OdbcConnection
-            Return CType(Me.m_objST2DBSomething, System.Data.Odbc.OdbcConnection)
+            Return CType(Me.m_objDBObject, System.Data.Odbc.OdbcConnection)
         End Function
 
     End Class

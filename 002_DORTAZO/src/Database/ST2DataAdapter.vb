@@ -36,29 +36,29 @@ Namespace Database
 				Case DBType.OLEDB
 					' The ST2Connection must wrap a connection of the matching provider, or this
 					' cast throws InvalidCastException.
-					Me.m_objST2DBSomething = New OleDbDataAdapter(strSelectCommand, CType(cnConnection.GetObject, OleDbConnection))
+					Me.m_objDBObject = New OleDbDataAdapter(strSelectCommand, CType(cnConnection.GetObject, OleDbConnection))
                     ' Only the SelectCommand is enlisted here. Insert, update and delete commands
                     ' added later need SetTrans before they share this transaction.
                     If Not (trsTransaction Is Nothing) Then
-                        CType(Me.m_objST2DBSomething, OleDbDataAdapter).SelectCommand.Transaction = CType(trsTransaction.GetObject(), OleDb.OleDbTransaction)
+                        CType(Me.m_objDBObject, OleDbDataAdapter).SelectCommand.Transaction = CType(trsTransaction.GetObject(), OleDb.OleDbTransaction)
                     End If
 					Me.m_DbType = type
 				Case DBType.ORACLE
-					Me.m_objST2DBSomething = New OracleDataAdapter(strSelectCommand, CType(cnConnection.GetObject, OracleConnection))
+					Me.m_objDBObject = New OracleDataAdapter(strSelectCommand, CType(cnConnection.GetObject, OracleConnection))
                     If Not (trsTransaction Is Nothing) Then
-                        CType(Me.m_objST2DBSomething, OracleDataAdapter).SelectCommand.Transaction = CType(trsTransaction.GetObject(), OracleClient.OracleTransaction)
+                        CType(Me.m_objDBObject, OracleDataAdapter).SelectCommand.Transaction = CType(trsTransaction.GetObject(), OracleClient.OracleTransaction)
                     End If
 					Me.m_DbType = type
 				Case DBType.SQLSERVER
-					Me.m_objST2DBSomething = New SqlDataAdapter(strSelectCommand, CType(cnConnection.GetObject, SqlConnection))
+					Me.m_objDBObject = New SqlDataAdapter(strSelectCommand, CType(cnConnection.GetObject, SqlConnection))
                     If Not (trsTransaction Is Nothing) Then
-                        CType(Me.m_objST2DBSomething, SqlDataAdapter).SelectCommand.Transaction = CType(trsTransaction.GetObject(), SqlClient.SqlTransaction)
+                        CType(Me.m_objDBObject, SqlDataAdapter).SelectCommand.Transaction = CType(trsTransaction.GetObject(), SqlClient.SqlTransaction)
                     End If
 					Me.m_DbType = type
 				Case DBType.ODBC
-					Me.m_objST2DBSomething = New OdbcDataAdapter(strSelectCommand, CType(cnConnection.GetObject, OdbcConnection))
+					Me.m_objDBObject = New OdbcDataAdapter(strSelectCommand, CType(cnConnection.GetObject, OdbcConnection))
                     If Not (trsTransaction Is Nothing) Then
-                        CType(Me.m_objST2DBSomething, OdbcDataAdapter).SelectCommand.Transaction = CType(trsTransaction.GetObject(), Odbc.OdbcTransaction)
+                        CType(Me.m_objDBObject, OdbcDataAdapter).SelectCommand.Transaction = CType(trsTransaction.GetObject(), Odbc.OdbcTransaction)
                     End If
 					Me.m_DbType = type
 				' An unrecognised type leaves the adapter field empty. The getters then return
@@ -79,16 +79,16 @@ Namespace Database
 					' The ST2Command must wrap a command of the matching provider, or the cast
 					' throws InvalidCastException. The adapter uses that command's connection and
 					' transaction as they stand, so nothing is enlisted here.
-					Me.m_objST2DBSomething = New OleDbDataAdapter(CType(cnSelectCommand.GetObject, OleDbCommand))
+					Me.m_objDBObject = New OleDbDataAdapter(CType(cnSelectCommand.GetObject, OleDbCommand))
 					Me.m_DbType = type
 				Case DBType.ORACLE
-					Me.m_objST2DBSomething = New OracleDataAdapter(CType(cnSelectCommand.GetObject, OracleCommand))
+					Me.m_objDBObject = New OracleDataAdapter(CType(cnSelectCommand.GetObject, OracleCommand))
 					Me.m_DbType = type
 				Case DBType.SQLSERVER
-					Me.m_objST2DBSomething = New SqlDataAdapter(CType(cnSelectCommand.GetObject, SqlCommand))
+					Me.m_objDBObject = New SqlDataAdapter(CType(cnSelectCommand.GetObject, SqlCommand))
 					Me.m_DbType = type
 				Case DBType.ODBC
-					Me.m_objST2DBSomething = New OdbcDataAdapter(CType(cnSelectCommand.GetObject, OdbcCommand))
+					Me.m_objDBObject = New OdbcDataAdapter(CType(cnSelectCommand.GetObject, OdbcCommand))
 					Me.m_DbType = type
 				Case Else
 
@@ -107,16 +107,16 @@ Namespace Database
 				Case "OleDbDataAdapter"
 					' The caller's adapter is kept by reference. Changes made through this wrapper
 					' act on the caller's instance, and Dispose disposes it.
-					Me.m_objST2DBSomething = da
+					Me.m_objDBObject = da
 					Me.m_DbType = DBType.OLEDB
 				Case "OracleDataAdapter"
-					Me.m_objST2DBSomething = da
+					Me.m_objDBObject = da
 					Me.m_DbType = DBType.ORACLE
 				Case "SqlDataAdapter"
-					Me.m_objST2DBSomething = da
+					Me.m_objDBObject = da
 					Me.m_DbType = DBType.SQLSERVER
 				Case "OdbcDataAdapter"
-					Me.m_objST2DBSomething = da
+					Me.m_objDBObject = da
 					Me.m_DbType = DBType.ODBC
 				Case Else
 
@@ -135,19 +135,19 @@ Namespace Database
 				Dim stStatement As ST2Command
 				' With no wrapped adapter the getter returns Nothing, because stStatement is never
 				' assigned.
-				If IsNothing(Me.m_objST2DBSomething) Then
+				If IsNothing(Me.m_objDBObject) Then
 				Else
-					Select Case TypeName(Me.m_objST2DBSomething)
+					Select Case TypeName(Me.m_objDBObject)
 						Case "OleDbDataAdapter"
 							' The provider's command is wrapped as it stands. When the adapter has
 							' no select command, Nothing is passed to ST2Command.
-							stStatement = New ST2Command(CType(Me.m_objST2DBSomething, OleDbDataAdapter).SelectCommand)
+							stStatement = New ST2Command(CType(Me.m_objDBObject, OleDbDataAdapter).SelectCommand)
 						Case "OracleDataAdapter"
-							stStatement = New ST2Command(CType(Me.m_objST2DBSomething, OracleDataAdapter).SelectCommand)
+							stStatement = New ST2Command(CType(Me.m_objDBObject, OracleDataAdapter).SelectCommand)
 						Case "SqlDataAdapter"
-							stStatement = New ST2Command(CType(Me.m_objST2DBSomething, SqlDataAdapter).SelectCommand)
+							stStatement = New ST2Command(CType(Me.m_objDBObject, SqlDataAdapter).SelectCommand)
 						Case "OdbcDataAdapter"
-							stStatement = New ST2Command(CType(Me.m_objST2DBSomething, OdbcDataAdapter).SelectCommand)
+							stStatement = New ST2Command(CType(Me.m_objDBObject, OdbcDataAdapter).SelectCommand)
 						Case Else
 
 					End Select
@@ -156,20 +156,20 @@ Namespace Database
 			End Get
 			Set(ByVal Value As ST2Command)
 				' With no wrapped adapter the assignment is dropped without an error.
-				If IsNothing(Me.m_objST2DBSomething) Then
+				If IsNothing(Me.m_objDBObject) Then
 				Else
-					Select Case TypeName(Me.m_objST2DBSomething)
+					Select Case TypeName(Me.m_objDBObject)
 						Case "OleDbDataAdapter"
 							' Value must not be Nothing, because GetObject is called on it before
 							' the cast. Its command must belong to the adapter's provider, or the
 							' cast throws InvalidCastException.
-							CType(Me.m_objST2DBSomething, OleDbDataAdapter).SelectCommand = CType(Value.GetObject(), OleDbCommand)
+							CType(Me.m_objDBObject, OleDbDataAdapter).SelectCommand = CType(Value.GetObject(), OleDbCommand)
 						Case "OracleDataAdapter"
-							CType(Me.m_objST2DBSomething, OracleDataAdapter).SelectCommand = CType(Value.GetObject(), OracleCommand)
+							CType(Me.m_objDBObject, OracleDataAdapter).SelectCommand = CType(Value.GetObject(), OracleCommand)
 						Case "SqlDataAdapter"
-							CType(Me.m_objST2DBSomething, SqlDataAdapter).SelectCommand = CType(Value.GetObject(), SqlCommand)
+							CType(Me.m_objDBObject, SqlDataAdapter).SelectCommand = CType(Value.GetObject(), SqlCommand)
 						Case "OdbcDataAdapter"
-							CType(Me.m_objST2DBSomething, OdbcDataAdapter).SelectCommand = CType(Value.GetObject(), OdbcCommand)
+							CType(Me.m_objDBObject, OdbcDataAdapter).SelectCommand = CType(Value.GetObject(), OdbcCommand)
 						Case Else
 
 					End Select
@@ -183,17 +183,17 @@ Namespace Database
 		Public Property UpdateCommand() As ST2Command
 			Get
 				Dim stStatement As ST2Command
-				If IsNothing(Me.m_objST2DBSomething) Then
+				If IsNothing(Me.m_objDBObject) Then
 				Else
-					Select Case TypeName(Me.m_objST2DBSomething)
+					Select Case TypeName(Me.m_objDBObject)
 						Case "OleDbDataAdapter"
-							stStatement = New ST2Command(CType(Me.m_objST2DBSomething, OleDbDataAdapter).UpdateCommand)
+							stStatement = New ST2Command(CType(Me.m_objDBObject, OleDbDataAdapter).UpdateCommand)
 						Case "OracleDataAdapter"
-							stStatement = New ST2Command(CType(Me.m_objST2DBSomething, OracleDataAdapter).UpdateCommand)
+							stStatement = New ST2Command(CType(Me.m_objDBObject, OracleDataAdapter).UpdateCommand)
 						Case "SqlDataAdapter"
-							stStatement = New ST2Command(CType(Me.m_objST2DBSomething, SqlDataAdapter).UpdateCommand)
+							stStatement = New ST2Command(CType(Me.m_objDBObject, SqlDataAdapter).UpdateCommand)
 						Case "OdbcDataAdapter"
-							stStatement = New ST2Command(CType(Me.m_objST2DBSomething, OdbcDataAdapter).UpdateCommand)
+							stStatement = New ST2Command(CType(Me.m_objDBObject, OdbcDataAdapter).UpdateCommand)
 						Case Else
 
 					End Select
@@ -201,17 +201,17 @@ Namespace Database
 				Return stStatement
 			End Get
 			Set(ByVal Value As ST2Command)
-				If IsNothing(Me.m_objST2DBSomething) Then
+				If IsNothing(Me.m_objDBObject) Then
 				Else
-					Select Case TypeName(Me.m_objST2DBSomething)
+					Select Case TypeName(Me.m_objDBObject)
 						Case "OleDbDataAdapter"
-							CType(Me.m_objST2DBSomething, OleDbDataAdapter).UpdateCommand = CType(Value.GetObject(), OleDbCommand)
+							CType(Me.m_objDBObject, OleDbDataAdapter).UpdateCommand = CType(Value.GetObject(), OleDbCommand)
 						Case "OracleDataAdapter"
-							CType(Me.m_objST2DBSomething, OracleDataAdapter).UpdateCommand = CType(Value.GetObject(), OracleCommand)
+							CType(Me.m_objDBObject, OracleDataAdapter).UpdateCommand = CType(Value.GetObject(), OracleCommand)
 						Case "SqlDataAdapter"
-							CType(Me.m_objST2DBSomething, SqlDataAdapter).UpdateCommand = CType(Value.GetObject(), SqlCommand)
+							CType(Me.m_objDBObject, SqlDataAdapter).UpdateCommand = CType(Value.GetObject(), SqlCommand)
 						Case "OdbcDataAdapter"
-							CType(Me.m_objST2DBSomething, OdbcDataAdapter).UpdateCommand = CType(Value.GetObject(), OdbcCommand)
+							CType(Me.m_objDBObject, OdbcDataAdapter).UpdateCommand = CType(Value.GetObject(), OdbcCommand)
 						Case Else
 
 					End Select
@@ -225,17 +225,17 @@ Namespace Database
 		Public Property InsertCommand() As ST2Command
 			Get
 				Dim stStatement As ST2Command
-				If IsNothing(Me.m_objST2DBSomething) Then
+				If IsNothing(Me.m_objDBObject) Then
 				Else
-					Select Case TypeName(Me.m_objST2DBSomething)
+					Select Case TypeName(Me.m_objDBObject)
 						Case "OleDbDataAdapter"
-							stStatement = New ST2Command(CType(Me.m_objST2DBSomething, OleDbDataAdapter).InsertCommand)
+							stStatement = New ST2Command(CType(Me.m_objDBObject, OleDbDataAdapter).InsertCommand)
 						Case "OracleDataAdapter"
-							stStatement = New ST2Command(CType(Me.m_objST2DBSomething, OracleDataAdapter).InsertCommand)
+							stStatement = New ST2Command(CType(Me.m_objDBObject, OracleDataAdapter).InsertCommand)
 						Case "SqlDataAdapter"
-							stStatement = New ST2Command(CType(Me.m_objST2DBSomething, SqlDataAdapter).InsertCommand)
+							stStatement = New ST2Command(CType(Me.m_objDBObject, SqlDataAdapter).InsertCommand)
 						Case "OdbcDataAdapter"
-							stStatement = New ST2Command(CType(Me.m_objST2DBSomething, OdbcDataAdapter).InsertCommand)
+							stStatement = New ST2Command(CType(Me.m_objDBObject, OdbcDataAdapter).InsertCommand)
 						Case Else
 
 					End Select
@@ -243,17 +243,17 @@ Namespace Database
 				Return stStatement
 			End Get
 			Set(ByVal Value As ST2Command)
-				If IsNothing(Me.m_objST2DBSomething) Then
+				If IsNothing(Me.m_objDBObject) Then
 				Else
-					Select Case TypeName(Me.m_objST2DBSomething)
+					Select Case TypeName(Me.m_objDBObject)
 						Case "OleDbDataAdapter"
-							CType(Me.m_objST2DBSomething, OleDbDataAdapter).InsertCommand = CType(Value.GetObject(), OleDbCommand)
+							CType(Me.m_objDBObject, OleDbDataAdapter).InsertCommand = CType(Value.GetObject(), OleDbCommand)
 						Case "OracleDataAdapter"
-							CType(Me.m_objST2DBSomething, OracleDataAdapter).InsertCommand = CType(Value.GetObject(), OracleCommand)
+							CType(Me.m_objDBObject, OracleDataAdapter).InsertCommand = CType(Value.GetObject(), OracleCommand)
 						Case "SqlDataAdapter"
-							CType(Me.m_objST2DBSomething, SqlDataAdapter).InsertCommand = CType(Value.GetObject(), SqlCommand)
+							CType(Me.m_objDBObject, SqlDataAdapter).InsertCommand = CType(Value.GetObject(), SqlCommand)
 						Case "OdbcDataAdapter"
-							CType(Me.m_objST2DBSomething, OdbcDataAdapter).InsertCommand = CType(Value.GetObject(), OdbcCommand)
+							CType(Me.m_objDBObject, OdbcDataAdapter).InsertCommand = CType(Value.GetObject(), OdbcCommand)
 						Case Else
 
 					End Select
@@ -267,17 +267,17 @@ Namespace Database
 		Public Property DeleteCommand() As ST2Command
 			Get
 				Dim stStatement As ST2Command
-				If IsNothing(Me.m_objST2DBSomething) Then
+				If IsNothing(Me.m_objDBObject) Then
 				Else
-					Select Case TypeName(Me.m_objST2DBSomething)
+					Select Case TypeName(Me.m_objDBObject)
 						Case "OleDbDataAdapter"
-							stStatement = New ST2Command(CType(Me.m_objST2DBSomething, OleDbDataAdapter).DeleteCommand)
+							stStatement = New ST2Command(CType(Me.m_objDBObject, OleDbDataAdapter).DeleteCommand)
 						Case "OracleDataAdapter"
-							stStatement = New ST2Command(CType(Me.m_objST2DBSomething, OracleDataAdapter).DeleteCommand)
+							stStatement = New ST2Command(CType(Me.m_objDBObject, OracleDataAdapter).DeleteCommand)
 						Case "SqlDataAdapter"
-							stStatement = New ST2Command(CType(Me.m_objST2DBSomething, SqlDataAdapter).DeleteCommand)
+							stStatement = New ST2Command(CType(Me.m_objDBObject, SqlDataAdapter).DeleteCommand)
 						Case "OdbcDataAdapter"
-							stStatement = New ST2Command(CType(Me.m_objST2DBSomething, OdbcDataAdapter).DeleteCommand)
+							stStatement = New ST2Command(CType(Me.m_objDBObject, OdbcDataAdapter).DeleteCommand)
 						Case Else
 
 					End Select
@@ -285,17 +285,17 @@ Namespace Database
 				Return stStatement
 			End Get
 			Set(ByVal Value As ST2Command)
-				If IsNothing(Me.m_objST2DBSomething) Then
+				If IsNothing(Me.m_objDBObject) Then
 				Else
-					Select Case TypeName(Me.m_objST2DBSomething)
+					Select Case TypeName(Me.m_objDBObject)
 						Case "OleDbDataAdapter"
-							CType(Me.m_objST2DBSomething, OleDbDataAdapter).DeleteCommand = CType(Value.GetObject(), OleDbCommand)
+							CType(Me.m_objDBObject, OleDbDataAdapter).DeleteCommand = CType(Value.GetObject(), OleDbCommand)
 						Case "OracleDataAdapter"
-							CType(Me.m_objST2DBSomething, OracleDataAdapter).DeleteCommand = CType(Value.GetObject(), OracleCommand)
+							CType(Me.m_objDBObject, OracleDataAdapter).DeleteCommand = CType(Value.GetObject(), OracleCommand)
 						Case "SqlDataAdapter"
-							CType(Me.m_objST2DBSomething, SqlDataAdapter).DeleteCommand = CType(Value.GetObject(), SqlCommand)
+							CType(Me.m_objDBObject, SqlDataAdapter).DeleteCommand = CType(Value.GetObject(), SqlCommand)
 						Case "OdbcDataAdapter"
-							CType(Me.m_objST2DBSomething, OdbcDataAdapter).DeleteCommand = CType(Value.GetObject(), OdbcCommand)
+							CType(Me.m_objDBObject, OdbcDataAdapter).DeleteCommand = CType(Value.GetObject(), OdbcCommand)
 						Case Else
 
 					End Select
@@ -314,7 +314,7 @@ Namespace Database
 			' DbDataAdapter is the common base of all four adapters, so one cast covers every
 			' provider. With no wrapped adapter the cast yields Nothing and the call throws
 			' NullReferenceException.
-			CType(Me.m_objST2DBSomething, DbDataAdapter).Dispose()
+			CType(Me.m_objDBObject, DbDataAdapter).Dispose()
 		End Sub
 
 
@@ -328,20 +328,20 @@ Namespace Database
 			' This stays 0 when no recognised adapter is wrapped, so a 0 result does not tell
 			' "nothing to update" apart from "no adapter".
 			Dim iReturnValue As Integer = 0
-			Select Case TypeName(Me.m_objST2DBSomething)
+			Select Case TypeName(Me.m_objDBObject)
 				Case "OleDbDataAdapter"
 					' Returns the number of rows successfully updated. Without a table name the
 					' adapter works on the table mapped from the default source name "Table". A
 					' row whose command affects no records raises DBConcurrencyException. A
 					' changed row with no matching insert, update or delete command raises
 					' InvalidOperationException.
-					iReturnValue = CType(Me.m_objST2DBSomething, OleDbDataAdapter).Update(dsDataSet)
+					iReturnValue = CType(Me.m_objDBObject, OleDbDataAdapter).Update(dsDataSet)
 				Case "OracleDataAdapter"
-					iReturnValue = CType(Me.m_objST2DBSomething, OracleDataAdapter).Update(dsDataSet)
+					iReturnValue = CType(Me.m_objDBObject, OracleDataAdapter).Update(dsDataSet)
 				Case "SqlDataAdapter"
-					iReturnValue = CType(Me.m_objST2DBSomething, SqlDataAdapter).Update(dsDataSet)
+					iReturnValue = CType(Me.m_objDBObject, SqlDataAdapter).Update(dsDataSet)
 				Case "OdbcDataAdapter"
-					iReturnValue = CType(Me.m_objST2DBSomething, OdbcDataAdapter).Update(dsDataSet)
+					iReturnValue = CType(Me.m_objDBObject, OdbcDataAdapter).Update(dsDataSet)
 				Case Else
 
 			End Select
@@ -357,17 +357,17 @@ Namespace Database
 		''' <returns>An integer value</returns>
 		Public Function Update(ByVal dsDataSet As DataSet, ByVal strTableName As String) As Integer
 			Dim iReturnValue As Integer = 0
-			Select Case TypeName(Me.m_objST2DBSomething)
+			Select Case TypeName(Me.m_objDBObject)
 				Case "OleDbDataAdapter"
 					' strTableName is the source table name looked up through the adapter's table
 					' mappings, which may differ from the DataTable's own name.
-					iReturnValue = CType(Me.m_objST2DBSomething, OleDbDataAdapter).Update(dsDataSet, strTableName)
+					iReturnValue = CType(Me.m_objDBObject, OleDbDataAdapter).Update(dsDataSet, strTableName)
 				Case "OracleDataAdapter"
-					iReturnValue = CType(Me.m_objST2DBSomething, OracleDataAdapter).Update(dsDataSet, strTableName)
+					iReturnValue = CType(Me.m_objDBObject, OracleDataAdapter).Update(dsDataSet, strTableName)
 				Case "SqlDataAdapter"
-					iReturnValue = CType(Me.m_objST2DBSomething, SqlDataAdapter).Update(dsDataSet, strTableName)
+					iReturnValue = CType(Me.m_objDBObject, SqlDataAdapter).Update(dsDataSet, strTableName)
 				Case "OdbcDataAdapter"
-					iReturnValue = CType(Me.m_objST2DBSomething, OdbcDataAdapter).Update(dsDataSet, strTableName)
+					iReturnValue = CType(Me.m_objDBObject, OdbcDataAdapter).Update(dsDataSet, strTableName)
 				Case Else
 
 			End Select
@@ -381,15 +381,15 @@ Namespace Database
 		''' <returns>An integer value</returns>
 		Public Function Update(ByVal tblDataSet As DataTable) As Integer
 			Dim iReturnValue As Integer = 0
-			Select Case TypeName(Me.m_objST2DBSomething)
+			Select Case TypeName(Me.m_objDBObject)
 				Case "OleDbDataAdapter"
-					iReturnValue = CType(Me.m_objST2DBSomething, OleDbDataAdapter).Update(tblDataSet)
+					iReturnValue = CType(Me.m_objDBObject, OleDbDataAdapter).Update(tblDataSet)
 				Case "OracleDataAdapter"
-					iReturnValue = CType(Me.m_objST2DBSomething, OracleDataAdapter).Update(tblDataSet)
+					iReturnValue = CType(Me.m_objDBObject, OracleDataAdapter).Update(tblDataSet)
 				Case "SqlDataAdapter"
-                    iReturnValue = CType(Me.m_objST2DBSomething, SqlDataAdapter).Update(tblDataSet)
+                    iReturnValue = CType(Me.m_objDBObject, SqlDataAdapter).Update(tblDataSet)
 				Case "OdbcDataAdapter"
-                    iReturnValue = CType(Me.m_objST2DBSomething, OdbcDataAdapter).Update(tblDataSet)
+                    iReturnValue = CType(Me.m_objDBObject, OdbcDataAdapter).Update(tblDataSet)
 				Case Else
 
 			End Select
@@ -403,17 +403,17 @@ Namespace Database
 		''' <returns>An integer value</returns>
 		Public Function Update(ByVal dwDataRows() As DataRow) As Integer
 			Dim iReturnValue As Integer = 0
-			Select Case TypeName(Me.m_objST2DBSomething)
+			Select Case TypeName(Me.m_objDBObject)
 				Case "OleDbDataAdapter"
                     ' Only the given rows are sent. An empty array returns 0 without touching the
                     ' data source.
-                    iReturnValue = CType(Me.m_objST2DBSomething, OleDbDataAdapter).Update(dwDataRows)
+                    iReturnValue = CType(Me.m_objDBObject, OleDbDataAdapter).Update(dwDataRows)
 				Case "OracleDataAdapter"
-                    iReturnValue = CType(Me.m_objST2DBSomething, OracleDataAdapter).Update(dwDataRows)
+                    iReturnValue = CType(Me.m_objDBObject, OracleDataAdapter).Update(dwDataRows)
 				Case "SqlDataAdapter"
-                    iReturnValue = CType(Me.m_objST2DBSomething, SqlDataAdapter).Update(dwDataRows)
+                    iReturnValue = CType(Me.m_objDBObject, SqlDataAdapter).Update(dwDataRows)
 				Case "OdbcDataAdapter"
-                    iReturnValue = CType(Me.m_objST2DBSomething, OdbcDataAdapter).Update(dwDataRows)
+                    iReturnValue = CType(Me.m_objDBObject, OdbcDataAdapter).Update(dwDataRows)
 				Case Else
 
 			End Select
@@ -427,17 +427,17 @@ Namespace Database
 		''' <returns>An integer value</returns>
 		Public Function Fill(ByVal dsDataSet As DataSet) As Integer
 			Dim iReturnValue As Integer = 0
-			Select Case TypeName(Me.m_objST2DBSomething)
+			Select Case TypeName(Me.m_objDBObject)
 				Case "OleDbDataAdapter"
 					' Returns the number of rows added or refreshed. Without a table name the
 					' results go to the table mapped from the default source name "Table".
-					iReturnValue = CType(Me.m_objST2DBSomething, OleDbDataAdapter).Fill(dsDataSet)
+					iReturnValue = CType(Me.m_objDBObject, OleDbDataAdapter).Fill(dsDataSet)
 				Case "OracleDataAdapter"
-					iReturnValue = CType(Me.m_objST2DBSomething, OracleDataAdapter).Fill(dsDataSet)
+					iReturnValue = CType(Me.m_objDBObject, OracleDataAdapter).Fill(dsDataSet)
 				Case "SqlDataAdapter"
-					iReturnValue = CType(Me.m_objST2DBSomething, SqlDataAdapter).Fill(dsDataSet)
+					iReturnValue = CType(Me.m_objDBObject, SqlDataAdapter).Fill(dsDataSet)
 				Case "OdbcDataAdapter"
-					iReturnValue = CType(Me.m_objST2DBSomething, OdbcDataAdapter).Fill(dsDataSet)
+					iReturnValue = CType(Me.m_objDBObject, OdbcDataAdapter).Fill(dsDataSet)
 				Case Else
 
 			End Select
@@ -452,15 +452,15 @@ Namespace Database
 		''' <returns>An integer value</returns>
 		Public Function Fill(ByVal dsDataSet As DataSet, ByVal strTableName As String) As Integer
 			Dim iReturnValue As Integer = 0
-			Select Case TypeName(Me.m_objST2DBSomething)
+			Select Case TypeName(Me.m_objDBObject)
 				Case "OleDbDataAdapter"
-					iReturnValue = CType(Me.m_objST2DBSomething, OleDbDataAdapter).Fill(dsDataSet, strTableName)
+					iReturnValue = CType(Me.m_objDBObject, OleDbDataAdapter).Fill(dsDataSet, strTableName)
 				Case "OracleDataAdapter"
-					iReturnValue = CType(Me.m_objST2DBSomething, OracleDataAdapter).Fill(dsDataSet, strTableName)
+					iReturnValue = CType(Me.m_objDBObject, OracleDataAdapter).Fill(dsDataSet, strTableName)
 				Case "SqlDataAdapter"
-					iReturnValue = CType(Me.m_objST2DBSomething, SqlDataAdapter).Fill(dsDataSet, strTableName)
+					iReturnValue = CType(Me.m_objDBObject, SqlDataAdapter).Fill(dsDataSet, strTableName)
 				Case "OdbcDataAdapter"
-					iReturnValue = CType(Me.m_objST2DBSomething, OdbcDataAdapter).Fill(dsDataSet, strTableName)
+					iReturnValue = CType(Me.m_objDBObject, OdbcDataAdapter).Fill(dsDataSet, strTableName)
 				Case Else
 
 			End Select
@@ -474,15 +474,15 @@ Namespace Database
 		''' <returns>An integer value</returns>
 		Public Function Fill(ByVal tblDataSet As DataTable) As Integer
 			Dim iReturnValue As Integer = 0
-			Select Case TypeName(Me.m_objST2DBSomething)
+			Select Case TypeName(Me.m_objDBObject)
 				Case "OleDbDataAdapter"
-					iReturnValue = CType(Me.m_objST2DBSomething, OleDbDataAdapter).Fill(tblDataSet)
+					iReturnValue = CType(Me.m_objDBObject, OleDbDataAdapter).Fill(tblDataSet)
 				Case "OracleDataAdapter"
-					iReturnValue = CType(Me.m_objST2DBSomething, OracleDataAdapter).Fill(tblDataSet)
+					iReturnValue = CType(Me.m_objDBObject, OracleDataAdapter).Fill(tblDataSet)
 				Case "SqlDataAdapter"
-					iReturnValue = CType(Me.m_objST2DBSomething, SqlDataAdapter).Fill(tblDataSet)
+					iReturnValue = CType(Me.m_objDBObject, SqlDataAdapter).Fill(tblDataSet)
 				Case "OdbcDataAdapter"
-					iReturnValue = CType(Me.m_objST2DBSomething, OdbcDataAdapter).Fill(tblDataSet)
+					iReturnValue = CType(Me.m_objDBObject, OdbcDataAdapter).Fill(tblDataSet)
 				Case Else
 
 			End Select
@@ -500,20 +500,20 @@ Namespace Database
 		Public Function Fill(ByVal dsDataSet As DataSet, ByVal iStart As Integer, _
 								ByVal iMax As Integer, ByVal strTableName As String) As Integer
 			Dim iReturnValue As Integer = 0
-			Select Case TypeName(Me.m_objST2DBSomething)
+			Select Case TypeName(Me.m_objDBObject)
 				Case "OleDbDataAdapter"
 					' The table name comes last here to match the provider overload. iStart is
 					' zero-based, and an iMax of 0 keeps all rows from iStart on. Example: iStart
 					' 20 and iMax 10 keep result rows 20 through 29. The first 20 rows are still
 					' read from the data source and discarded, so this does not page on the
 					' server.
-					iReturnValue = CType(Me.m_objST2DBSomething, OleDbDataAdapter).Fill(dsDataSet, iStart, iMax, strTableName)
+					iReturnValue = CType(Me.m_objDBObject, OleDbDataAdapter).Fill(dsDataSet, iStart, iMax, strTableName)
 				Case "OracleDataAdapter"
-					iReturnValue = CType(Me.m_objST2DBSomething, OracleDataAdapter).Fill(dsDataSet, iStart, iMax, strTableName)
+					iReturnValue = CType(Me.m_objDBObject, OracleDataAdapter).Fill(dsDataSet, iStart, iMax, strTableName)
 				Case "SqlDataAdapter"
-					iReturnValue = CType(Me.m_objST2DBSomething, SqlDataAdapter).Fill(dsDataSet, iStart, iMax, strTableName)
+					iReturnValue = CType(Me.m_objDBObject, SqlDataAdapter).Fill(dsDataSet, iStart, iMax, strTableName)
 				Case "OdbcDataAdapter"
-					iReturnValue = CType(Me.m_objST2DBSomething, OdbcDataAdapter).Fill(dsDataSet, iStart, iMax, strTableName)
+					iReturnValue = CType(Me.m_objDBObject, OdbcDataAdapter).Fill(dsDataSet, iStart, iMax, strTableName)
 				Case Else
 
 			End Select
@@ -538,60 +538,60 @@ Namespace Database
 					' Only commands already present are enlisted. A command assigned through a
 					' property setter after this call runs outside the transaction, so call
 					' SetTrans after all four commands are set.
-					If Not CType(Me.m_objST2DBSomething, OleDbDataAdapter).SelectCommand Is Nothing Then
+					If Not CType(Me.m_objDBObject, OleDbDataAdapter).SelectCommand Is Nothing Then
                         ' The ST2Transaction must wrap a transaction of the same provider as the
                         ' adapter, or the cast throws InvalidCastException. The transaction is
                         ' read only when at least one command exists, so passing Nothing fails
                         ' only in that case.
-                        CType(Me.m_objST2DBSomething, OleDbDataAdapter).SelectCommand.Transaction = CType(trsTransaction.GetObject(), OleDb.OleDbTransaction)
+                        CType(Me.m_objDBObject, OleDbDataAdapter).SelectCommand.Transaction = CType(trsTransaction.GetObject(), OleDb.OleDbTransaction)
 					End If
-					If Not CType(Me.m_objST2DBSomething, OleDbDataAdapter).UpdateCommand Is Nothing Then
-                        CType(Me.m_objST2DBSomething, OleDbDataAdapter).UpdateCommand.Transaction = CType(trsTransaction.GetObject(), OleDb.OleDbTransaction)
+					If Not CType(Me.m_objDBObject, OleDbDataAdapter).UpdateCommand Is Nothing Then
+                        CType(Me.m_objDBObject, OleDbDataAdapter).UpdateCommand.Transaction = CType(trsTransaction.GetObject(), OleDb.OleDbTransaction)
 					End If
-					If Not CType(Me.m_objST2DBSomething, OleDbDataAdapter).InsertCommand Is Nothing Then
-                        CType(Me.m_objST2DBSomething, OleDbDataAdapter).InsertCommand.Transaction = CType(trsTransaction.GetObject(), OleDb.OleDbTransaction)
+					If Not CType(Me.m_objDBObject, OleDbDataAdapter).InsertCommand Is Nothing Then
+                        CType(Me.m_objDBObject, OleDbDataAdapter).InsertCommand.Transaction = CType(trsTransaction.GetObject(), OleDb.OleDbTransaction)
 					End If
-					If Not CType(Me.m_objST2DBSomething, OleDbDataAdapter).DeleteCommand Is Nothing Then
-                        CType(Me.m_objST2DBSomething, OleDbDataAdapter).DeleteCommand.Transaction = CType(trsTransaction.GetObject(), oleDb.OleDbTransaction)
+					If Not CType(Me.m_objDBObject, OleDbDataAdapter).DeleteCommand Is Nothing Then
+                        CType(Me.m_objDBObject, OleDbDataAdapter).DeleteCommand.Transaction = CType(trsTransaction.GetObject(), oleDb.OleDbTransaction)
 					End If
 				Case DBType.ORACLE
-					If Not CType(Me.m_objST2DBSomething, OracleDataAdapter).SelectCommand Is Nothing Then
-                        CType(Me.m_objST2DBSomething, OracleDataAdapter).SelectCommand.Transaction = CType(trsTransaction.GetObject(), OracleClient.OracleTransaction)
+					If Not CType(Me.m_objDBObject, OracleDataAdapter).SelectCommand Is Nothing Then
+                        CType(Me.m_objDBObject, OracleDataAdapter).SelectCommand.Transaction = CType(trsTransaction.GetObject(), OracleClient.OracleTransaction)
 					End If
-					If Not CType(Me.m_objST2DBSomething, OracleDataAdapter).UpdateCommand Is Nothing Then
-                        CType(Me.m_objST2DBSomething, OracleDataAdapter).UpdateCommand.Transaction = CType(trsTransaction.GetObject(), OracleClient.OracleTransaction)
+					If Not CType(Me.m_objDBObject, OracleDataAdapter).UpdateCommand Is Nothing Then
+                        CType(Me.m_objDBObject, OracleDataAdapter).UpdateCommand.Transaction = CType(trsTransaction.GetObject(), OracleClient.OracleTransaction)
 					End If
-					If Not CType(Me.m_objST2DBSomething, OracleDataAdapter).InsertCommand Is Nothing Then
-                        CType(Me.m_objST2DBSomething, OracleDataAdapter).InsertCommand.Transaction = CType(trsTransaction.GetObject(), OracleClient.OracleTransaction)
+					If Not CType(Me.m_objDBObject, OracleDataAdapter).InsertCommand Is Nothing Then
+                        CType(Me.m_objDBObject, OracleDataAdapter).InsertCommand.Transaction = CType(trsTransaction.GetObject(), OracleClient.OracleTransaction)
 					End If
-					If Not CType(Me.m_objST2DBSomething, OracleDataAdapter).DeleteCommand Is Nothing Then
-                        CType(Me.m_objST2DBSomething, OracleDataAdapter).DeleteCommand.Transaction = CType(trsTransaction.GetObject(), OracleClient.OracleTransaction)
+					If Not CType(Me.m_objDBObject, OracleDataAdapter).DeleteCommand Is Nothing Then
+                        CType(Me.m_objDBObject, OracleDataAdapter).DeleteCommand.Transaction = CType(trsTransaction.GetObject(), OracleClient.OracleTransaction)
 					End If
 				Case DBType.SQLSERVER
-					If Not CType(Me.m_objST2DBSomething, SqlDataAdapter).SelectCommand Is Nothing Then
-                        CType(Me.m_objST2DBSomething, SqlDataAdapter).SelectCommand.Transaction = CType(trsTransaction.GetObject(), SqlClient.SqlTransaction)
+					If Not CType(Me.m_objDBObject, SqlDataAdapter).SelectCommand Is Nothing Then
+                        CType(Me.m_objDBObject, SqlDataAdapter).SelectCommand.Transaction = CType(trsTransaction.GetObject(), SqlClient.SqlTransaction)
 					End If
-					If Not CType(Me.m_objST2DBSomething, SqlDataAdapter).UpdateCommand Is Nothing Then
-                        CType(Me.m_objST2DBSomething, SqlDataAdapter).UpdateCommand.Transaction = CType(trsTransaction.GetObject(), SqlClient.SqlTransaction)
+					If Not CType(Me.m_objDBObject, SqlDataAdapter).UpdateCommand Is Nothing Then
+                        CType(Me.m_objDBObject, SqlDataAdapter).UpdateCommand.Transaction = CType(trsTransaction.GetObject(), SqlClient.SqlTransaction)
 					End If
-					If Not CType(Me.m_objST2DBSomething, SqlDataAdapter).InsertCommand Is Nothing Then
-                        CType(Me.m_objST2DBSomething, SqlDataAdapter).InsertCommand.Transaction = CType(trsTransaction.GetObject(), SqlClient.SqlTransaction)
+					If Not CType(Me.m_objDBObject, SqlDataAdapter).InsertCommand Is Nothing Then
+                        CType(Me.m_objDBObject, SqlDataAdapter).InsertCommand.Transaction = CType(trsTransaction.GetObject(), SqlClient.SqlTransaction)
 					End If
-					If Not CType(Me.m_objST2DBSomething, SqlDataAdapter).DeleteCommand Is Nothing Then
-                        CType(Me.m_objST2DBSomething, SqlDataAdapter).DeleteCommand.Transaction = CType(trsTransaction.GetObject(), SqlClient.SqlTransaction)
+					If Not CType(Me.m_objDBObject, SqlDataAdapter).DeleteCommand Is Nothing Then
+                        CType(Me.m_objDBObject, SqlDataAdapter).DeleteCommand.Transaction = CType(trsTransaction.GetObject(), SqlClient.SqlTransaction)
 					End If
 				Case DBType.ODBC
-					If Not CType(Me.m_objST2DBSomething, OdbcDataAdapter).SelectCommand Is Nothing Then
-                        CType(Me.m_objST2DBSomething, OdbcDataAdapter).SelectCommand.Transaction = CType(trsTransaction.GetObject(), odbc.OdbcTransaction)
+					If Not CType(Me.m_objDBObject, OdbcDataAdapter).SelectCommand Is Nothing Then
+                        CType(Me.m_objDBObject, OdbcDataAdapter).SelectCommand.Transaction = CType(trsTransaction.GetObject(), odbc.OdbcTransaction)
 					End If
-					If Not CType(Me.m_objST2DBSomething, OdbcDataAdapter).UpdateCommand Is Nothing Then
-                        CType(Me.m_objST2DBSomething, OdbcDataAdapter).UpdateCommand.Transaction = CType(trsTransaction.GetObject(), Odbc.OdbcTransaction)
+					If Not CType(Me.m_objDBObject, OdbcDataAdapter).UpdateCommand Is Nothing Then
+                        CType(Me.m_objDBObject, OdbcDataAdapter).UpdateCommand.Transaction = CType(trsTransaction.GetObject(), Odbc.OdbcTransaction)
 					End If
-                    If Not CType(Me.m_objST2DBSomething, OdbcDataAdapter).InsertCommand Is Nothing Then
-                        CType(Me.m_objST2DBSomething, OdbcDataAdapter).InsertCommand.Transaction = CType(trsTransaction.GetObject(), Odbc.OdbcTransaction)
+                    If Not CType(Me.m_objDBObject, OdbcDataAdapter).InsertCommand Is Nothing Then
+                        CType(Me.m_objDBObject, OdbcDataAdapter).InsertCommand.Transaction = CType(trsTransaction.GetObject(), Odbc.OdbcTransaction)
                     End If
-					If Not CType(Me.m_objST2DBSomething, OdbcDataAdapter).DeleteCommand Is Nothing Then
-                        CType(Me.m_objST2DBSomething, OdbcDataAdapter).DeleteCommand.Transaction = CType(trsTransaction.GetObject(), Odbc.OdbcTransaction)
+					If Not CType(Me.m_objDBObject, OdbcDataAdapter).DeleteCommand Is Nothing Then
+                        CType(Me.m_objDBObject, OdbcDataAdapter).DeleteCommand.Transaction = CType(trsTransaction.GetObject(), Odbc.OdbcTransaction)
 					End If
 				Case Else
 
@@ -607,16 +607,16 @@ Namespace Database
 		''' these four.
 		''' </summary>
 		Public Function GetObjectAsOleDB() As System.Data.OleDb.OleDbDataAdapter
-			Return CType(Me.m_objST2DBSomething, OleDbDataAdapter)
+			Return CType(Me.m_objDBObject, OleDbDataAdapter)
 		End Function
 		Public Function GetObjectAsOracle() As System.Data.OracleClient.OracleDataAdapter
-			Return CType(Me.m_objST2DBSomething, OracleDataAdapter)
+			Return CType(Me.m_objDBObject, OracleDataAdapter)
 		End Function
 		Public Function GetObjectAsSql() As System.Data.SqlClient.SqlDataAdapter
-			Return CType(Me.m_objST2DBSomething, SqlDataAdapter)
+			Return CType(Me.m_objDBObject, SqlDataAdapter)
 		End Function
 		Public Function GetObjectAsOdbc() As System.Data.Odbc.OdbcDataAdapter
-			Return CType(Me.m_objST2DBSomething, OdbcDataAdapter)
+			Return CType(Me.m_objDBObject, OdbcDataAdapter)
 		End Function
 #End Region
 

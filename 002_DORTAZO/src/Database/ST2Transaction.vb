@@ -18,19 +18,19 @@ Namespace Database
         Public Sub New(ByVal tran As System.Data.IDbTransaction)
             Select Case TypeName(tran)
                 Case "OleDbTransaction"
-                    Me.m_objST2DBSomething = tran
+                    Me.m_objDBObject = tran
                     Me.m_DbType = DBType.OLEDB
 
                 Case "OracleTransaction"
-                    Me.m_objST2DBSomething = tran
+                    Me.m_objDBObject = tran
                     Me.m_DbType = DBType.ORACLE
 
                 Case "SqlTransaction"
-                    Me.m_objST2DBSomething = tran
+                    Me.m_objDBObject = tran
                     Me.m_DbType = DBType.SQLSERVER
 
                 Case "OdbcTransaction"
-                    Me.m_objST2DBSomething = tran
+                    Me.m_objDBObject = tran
                     Me.m_DbType = DBType.ODBC
 
             End Select
@@ -46,7 +46,7 @@ Namespace Database
         Public Sub Commit()
             ' The cast goes through IDbTransaction, so Commit works for every provider accepted by
             ' the constructor. When no transaction is held, it throws NullReferenceException.
-            Dim m_tran As System.Data.IDbTransaction = CType(Me.m_objST2DBSomething, System.Data.IDbTransaction)
+            Dim m_tran As System.Data.IDbTransaction = CType(Me.m_objDBObject, System.Data.IDbTransaction)
             m_tran.Commit()
         End Sub
 
@@ -59,7 +59,7 @@ Namespace Database
         Public Sub RollBack()
             ' Same rules as Commit. It throws NullReferenceException when the constructor matched
             ' no provider.
-            Dim m_tran As System.Data.IDbTransaction = CType(Me.m_objST2DBSomething, System.Data.IDbTransaction)
+            Dim m_tran As System.Data.IDbTransaction = CType(Me.m_objDBObject, System.Data.IDbTransaction)
             m_tran.Rollback()
         End Sub
 
@@ -72,7 +72,7 @@ Namespace Database
         Public Function GetObjectAsOleDB() As System.Data.OleDb.OleDbTransaction
             ' Throws InvalidCastException when the held transaction belongs to another provider.
             ' Check GetDBType before calling any GetObjectAs method.
-            Return CType(Me.m_objST2DBSomething, System.Data.OleDb.OleDbTransaction)
+            Return CType(Me.m_objDBObject, System.Data.OleDb.OleDbTransaction)
         End Function
 
         '*****************************************************************************
@@ -82,7 +82,7 @@ Namespace Database
         '　備考：
         '*****************************************************************************
         Public Function GetObjectAsOracle() As System.Data.OracleClient.OracleTransaction
-            Return CType(Me.m_objST2DBSomething, System.Data.OracleClient.OracleTransaction)
+            Return CType(Me.m_objDBObject, System.Data.OracleClient.OracleTransaction)
         End Function
 
         '*****************************************************************************
@@ -92,7 +92,7 @@ Namespace Database
         '　備考：
         '*****************************************************************************
         Public Function GetObjectAsSql() As System.Data.SqlClient.SqlTransaction
-            Return CType(Me.m_objST2DBSomething, System.Data.SqlClient.SqlTransaction)
+            Return CType(Me.m_objDBObject, System.Data.SqlClient.SqlTransaction)
         End Function
 
         '*****************************************************************************
@@ -102,7 +102,7 @@ Namespace Database
         '　備考：
         '*****************************************************************************
         Public Function GetObjectAsOdbc() As System.Data.Odbc.OdbcTransaction
-            Return CType(Me.m_objST2DBSomething, System.Data.Odbc.OdbcTransaction)
+            Return CType(Me.m_objDBObject, System.Data.Odbc.OdbcTransaction)
         End Function
 
     End Class
@@ -116,7 +116,7 @@ Namespace Database
     Public Class ST2DBObject
 
         Protected m_DbType As DBType  'データベース種別
-        Protected m_objST2DBSomething As Object  'データベースオブジェクト
+        Protected m_objDBObject As Object  'データベースオブジェクト
 
         '************************************************************
         '　機能：
@@ -127,7 +127,7 @@ Namespace Database
         Public Sub New()
             ' UNKNOWN with no object is the state until a subclass stores a provider object.
             Me.m_DbType = DBType.UNKNOWN
-            Me.m_objST2DBSomething = Nothing
+            Me.m_objDBObject = Nothing
         End Sub
 
         '*****************************************************************************
@@ -148,7 +148,7 @@ Namespace Database
         '*****************************************************************************
         Public Function GetObject() As Object
             ' Returns the stored object as it is, without a cast.
-            Return Me.m_objST2DBSomething
+            Return Me.m_objDBObject
         End Function
 
     End Class

@@ -87,9 +87,9 @@ Namespace Common.Util
 		''' 文字列を指定バイト数で分割します(区切り文字なし)
 		''' </summary>
 		''' <param name="StringData">分割するデータ</param>
-		''' <param name="SpritByte">分割するバイト数</param>
+		''' <param name="SplitByte">分割するバイト数</param>
 		''' <returns>分割した文字列</returns>
-		Public Overloads Shared Function GetSplitByteString(ByVal StringData As String, ByVal SpritByte As Integer) As String()
+		Public Overloads Shared Function GetSplitByteString(ByVal StringData As String, ByVal SplitByte As Integer) As String()
 			Dim intCount As Integer
 			Dim sb As New StringBuilder
 			Dim enc As System.Text.Encoding
@@ -113,7 +113,7 @@ Namespace Common.Util
 				sb.Append(strChar(j))
 
 				' The test adds the next character to the buffer, so a piece is closed before that
-				' character would pass SpritByte. For example, "あいう" with SpritByte 4 gives
+				' character would pass SplitByte. For example, "あいう" with SplitByte 4 gives
 				' {"あい","う"}.
 				If j + 1 > StringData.Length - 1 Then
 					lngByte = enc.GetByteCount(sb.ToString())
@@ -122,7 +122,7 @@ Namespace Common.Util
 				End If
 
 				'指定バイト数を超える場合は分割する
-				If lngByte > SpritByte Then
+				If lngByte > SplitByte Then
 					ReDim Preserve strReturnValue(intCount)
 					strReturnValue(intCount) = sb.ToString()
 					sb = Nothing
