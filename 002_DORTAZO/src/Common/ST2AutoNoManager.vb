@@ -110,7 +110,7 @@ Namespace Common
 					'リストサイズ
 					For i = 0 To (NoIdx - 1)
 						'加算分
-						NewNo = ACQ_NO + CType(i, Decimal) + 1D
+						NewNo = ACQ_NO + i + 1D
 						' Example: stored 41 and NoIdx 3 give numbers 42, 43 and 44. The counter
 						' is not changed.
 						retTempNoArray(i) = GetFormatNo(ST2StringUtil.ConvNullValueToString(dr("ATN_PRE_VAL")), CInt(dr("ATN_DGT_QTY")), NewNo)
@@ -221,7 +221,7 @@ Namespace Common
 					'リストサイズ
 					For i = 0 To (NoIdx - 1)
 						'加算分
-						NewACQ_NO = ACQ_NO + CType(i, Decimal) + 1D
+						NewACQ_NO = ACQ_NO + i + 1D
 						PermanentNoArray(i) = GetFormatNo(ST2StringUtil.ConvNullValueToString(dr("ATN_PRE_VAL")), CInt(dr("ATN_DGT_QTY")), NewACQ_NO)
 					Next i
 				End If

@@ -160,7 +160,7 @@ Namespace Common.App
                                 labelText = node.Attributes.GetNamedItem("Text").Value
 
                                 'ウィンドウに適用
-                                CType(frmForm, Control).Text = labelText
+                                frmForm.Text = labelText
                             Catch ex As System.Exception
                                 System.Diagnostics.Debug.WriteLine("フォームタイトルの指定が不正:name[" & name & "]")
                             End Try

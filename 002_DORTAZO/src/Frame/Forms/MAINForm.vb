@@ -426,39 +426,39 @@ Public Class MAINForm
         For i = 0 To sMode.Length - 1
             Select Case CInt(sMode.Substring(i, 1))
                 '登録
-                Case 1
+                Case ST2ToolBarButton.Execute
                     BT_EXECUTE.Enabled = True
                     Continue For
                     '削除
-                Case 2
+                Case ST2ToolBarButton.Delete
                     BT_DELETE.Enabled = True
                     Continue For
                     'クリア
-                Case 3
+                Case ST2ToolBarButton.Clear
                     BT_CLEAR.Enabled = True
                     Continue For
                     '検索
-                Case 5
+                Case ST2ToolBarButton.Serch
                     BT_SERCH.Enabled = True
                     Continue For
                     '一覧
-                Case 6
+                Case ST2ToolBarButton.List
                     BT_LIST.Enabled = True
                     Continue For
                     '印刷設定
-                Case 7
+                Case ST2ToolBarButton.OutPutSetting
                     BT_PRINTSET.Enabled = True
                     Continue For
                     '印刷
-                Case 8
+                Case ST2ToolBarButton.OutPut
                     BT_OUTPUT.Enabled = True
                     Continue For
                     'エクセル
-                Case 4
+                Case ST2ToolBarButton.ToExcel
                     BT_TOEXCEL.Enabled = True
                     Continue For
                     '終了
-                Case 9
+                Case ST2ToolBarButton.Finish
                     BT_END.Enabled = True
                     Continue For
             End Select

@@ -144,11 +144,11 @@ Namespace Frame.Forms
 
                 'TKBrowに表示している行がデータ行でない場合、何もしない
                 Dim objRow As Object = grid.Splits(grid.SplitIndex).Rows(iTGRow)
-                Dim Tvrow As C1.Win.C1TrueDBGrid.BaseGrid.ViewRow
+                Dim viewRow As C1.Win.C1TrueDBGrid.BaseGrid.ViewRow
                 ' An exact type match is required, so rows of any other row class end the lookup.
                 If objRow.GetType Is GetType(C1.Win.C1TrueDBGrid.BaseGrid.ViewRow) Then
-                    Tvrow = CType(objRow, C1.Win.C1TrueDBGrid.BaseGrid.ViewRow)
-                    If Tvrow.RowType <> C1.Win.C1TrueDBGrid.RowTypeEnum.DataRow Then
+                    viewRow = CType(objRow, C1.Win.C1TrueDBGrid.BaseGrid.ViewRow)
+                    If viewRow.RowType <> C1.Win.C1TrueDBGrid.RowTypeEnum.DataRow Then
                         Exit Try
                     End If
                 Else

@@ -598,15 +598,11 @@ Namespace Frame.Logics
 
         'カラム番号で取得
         Public Function ReturnValue(ByVal Index As Integer) As DataColumn
-            Dim oCol As DataColumn
-            oCol = mDtView.Table.Columns(Index)
-            Return oCol
+            Return mDtView.Table.Columns(Index)
         End Function
         '項目名称で取得
         Public Function ReturnValue(ByVal sFieldName As String) As DataColumn
-            Dim oCol As DataColumn
-            oCol = mDtView.Table.Columns(sFieldName)
-            Return oCol
+            Return mDtView.Table.Columns(sFieldName)
         End Function
 
         '現在の行とすべての行を返す
@@ -902,16 +898,16 @@ Namespace Frame.Logics
 
             End Function
 
-            Private Function AddtionalQuery() As String
+            Private Function AdditionalQuery() As String
                 Dim sCtrlStr As String
                 sCtrlStr = ""
 
                 'プロパティーで追加されているSQLを取得
                 If Owner.mAddSQLBdr.ToString <> "" Then
                     sCtrlStr &= Owner.mAddSQLBdr.ToString
-                    AddtionalQuery = sCtrlStr
+                    AdditionalQuery = sCtrlStr
                 Else
-                    AddtionalQuery = ""
+                    AdditionalQuery = ""
                 End If
             End Function
 
@@ -989,7 +985,7 @@ Namespace Frame.Logics
                 '先頭ページも、次・前ページと同じく Rank の条件を持つ
                 If Not bIsChanged Then sCtrlStr &= "Rank <= " & Owner.PagingRowCount.ToString & " AND" & vbCrLf
 
-                s = AddtionalQuery()
+                s = AdditionalQuery()
 
                 If Owner.GroupingColumns Is Nothing = False Then
                     If Owner.GroupingColumns.Trim <> "" Then
@@ -1048,10 +1044,10 @@ Namespace Frame.Logics
                 m_sbLines = New System.Text.StringBuilder
             End Sub
 
-            Public Sub Remove(ByVal sAddedSQLLie As String)
+            Public Sub Remove(ByVal sAddedSQLLine As String)
                 '追加した行（改行まで）と一致する最初の行を除く。先頭に改行を補って、行頭からの一致だけを探す
-                Dim nI As Integer = (vbLf & m_sbLines.ToString()).IndexOf(vbLf & sAddedSQLLie & vbCrLf)
-                If nI >= 0 Then m_sbLines.Remove(nI, (sAddedSQLLie & vbCrLf).Length)
+                Dim nI As Integer = (vbLf & m_sbLines.ToString()).IndexOf(vbLf & sAddedSQLLine & vbCrLf)
+                If nI >= 0 Then m_sbLines.Remove(nI, (sAddedSQLLine & vbCrLf).Length)
             End Sub
 
             'Index 番目（0 から）に追加した行を除く

@@ -194,11 +194,11 @@ Namespace Common.Controls.Additional
             s = s.Replace(")", " ")
         End Sub
         Private Sub SetFieldName(ByVal s As String)
-            Dim _strtrimS As String = s.Trim
+            Dim sTrimmed As String = s.Trim
             Dim _i As Integer
-            _i = _strtrimS.IndexOf(" ")
+            _i = sTrimmed.IndexOf(" ")
             ' A source with no space makes IndexOf return -1, and Substring then throws.
-            mFieldName = Trim(_strtrimS.Substring(0, _i))
+            mFieldName = Trim(sTrimmed.Substring(0, _i))
         End Sub
         ''' <summary>
         ''' Example: "A = 1 AND" loses its last "AND", then "=" becomes a space, leaving "A   1".

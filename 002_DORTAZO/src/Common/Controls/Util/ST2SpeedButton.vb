@@ -206,7 +206,7 @@ Namespace Common.Controls.Util
         '*******************************
         Protected Overrides Sub OnPaint(ByVal pe As PaintEventArgs)
             Dim g As Graphics = pe.Graphics
-            Dim dispenalbebrush As SolidBrush = New SolidBrush(SystemColors.GrayText)
+            Dim disabledBrush As SolidBrush = New SolidBrush(SystemColors.GrayText)
             Dim r As Rectangle
             r.Size = Me.Size
             ControlPaint.DrawButton(g, r, CType(mButtonState, ButtonState))
@@ -219,9 +219,9 @@ Namespace Common.Controls.Util
             If Me.Enabled Then
                 g.DrawString(mCaption, ButtonFont, mBrush, mPos.X, mPos.Y)
             Else
-                g.DrawString(mCaption, ButtonFont, dispenalbebrush, mPos.X, mPos.Y)
+                g.DrawString(mCaption, ButtonFont, disabledBrush, mPos.X, mPos.Y)
             End If
-            dispenalbebrush.Dispose()
+            disabledBrush.Dispose()
             ' Base painting comes after, so it can draw over the face and caption.
             MyBase.OnPaint(pe)
         End Sub

@@ -178,7 +178,7 @@ Namespace Common.Controls.Util
         '*******************************
         Protected Overrides Sub OnPaint(ByVal pe As PaintEventArgs)
             Dim g As Graphics = pe.Graphics
-            Dim dispenalbebrush As SolidBrush = New SolidBrush(SystemColors.GrayText)
+            Dim disabledBrush As SolidBrush = New SolidBrush(SystemColors.GrayText)
 
             ' r starts at (0, 0), so the button face covers the whole control.
             Dim r As Rectangle
@@ -193,9 +193,9 @@ Namespace Common.Controls.Util
             If Me.Enabled Then
                 g.DrawString(mCaption, ButtonFont, mBrush, mPos.X, mPos.Y)
             Else
-                g.DrawString(mCaption, ButtonFont, dispenalbebrush, mPos.X, mPos.Y)
+                g.DrawString(mCaption, ButtonFont, disabledBrush, mPos.X, mPos.Y)
             End If
-            dispenalbebrush.Dispose()
+            disabledBrush.Dispose()
 
             ' Base painting runs last, so anything it draws lands on top of the button.
             MyBase.OnPaint(pe)
