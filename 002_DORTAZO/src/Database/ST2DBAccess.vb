@@ -63,11 +63,7 @@ Namespace Database
         ''' <returns>Connectionオブジェクト</returns>
         ''' <remarks></remarks>
         Public Function CreateConnection() As ST2Connection
-            Dim ConnOb As ST2Connection = Nothing
-
-            ConnOb = New ST2Connection(Me.GetDBType(), m_strConnection)
-
-            Return ConnOb
+            Return New ST2Connection(Me.GetDBType(), m_strConnection)
 
         End Function
 
@@ -77,13 +73,9 @@ Namespace Database
         ''' <returns>Commandオブジェクト</returns>
         ''' <remarks></remarks>
         Public Function CreateCommand(ByVal SQL As String) As ST2Command
-            Dim CmdOb As ST2Command = Nothing
-
             ' The command gets Conn and Trans as they are now. A command made before BeginTrans
             ' does not join the later transaction.
-            CmdOb = New ST2Command(SQL, Me.Conn, Me.Trans)
-
-            Return CmdOb
+            Return New ST2Command(SQL, Me.Conn, Me.Trans)
 
         End Function
 
@@ -93,22 +85,14 @@ Namespace Database
         ''' <returns>Commandオブジェクト</returns>
         ''' <remarks></remarks>
         Public Function CreateDataAdapter(ByVal SQL As String) As ST2DataAdapter
-            Dim DaOb As ST2DataAdapter = Nothing
-
             ' As with CreateCommand, the adapter gets Conn and Trans as they are at creation time.
-            DaOb = New ST2DataAdapter(Me.GetDBType(), SQL, Me.Conn, Me.Trans)
-
-            Return DaOb
+            Return New ST2DataAdapter(Me.GetDBType(), SQL, Me.Conn, Me.Trans)
 
         End Function
 
         Public Function CreateDataAdapter(ByVal cmd As ST2Command) As ST2DataAdapter
-            Dim DaOb As ST2DataAdapter = Nothing
-
             ' This overload passes neither Conn nor Trans, so the command must carry its own.
-            DaOb = New ST2DataAdapter(Me.GetDBType(), cmd)
-
-            Return DaOb
+            Return New ST2DataAdapter(Me.GetDBType(), cmd)
 
         End Function
 
@@ -442,7 +426,7 @@ Namespace Database
         ''' ・Connectionがnull or Closeならオープン
         ''' ・結果セットの生成
         ''' </remarks>
-        Public Function ExecuteReader(ByVal cmd As ST2Command, Optional ByVal cmdbhv As Data.CommandBehavior = 0) As IDataReader
+        Public Function ExecuteReader(ByVal cmd As ST2Command, Optional ByVal cmdbhv As Data.CommandBehavior = CommandBehavior.Default) As IDataReader
             Dim r As IDataReader = Nothing
 
             Try
@@ -455,8 +439,7 @@ Namespace Database
                 End If
 
                 ' The reader is returned open and the caller must close it. With
-                ' CommandBehavior.CloseConnection, closing the reader also closes Conn. The
-                ' default of 0 is CommandBehavior.Default.
+                ' CommandBehavior.CloseConnection, closing the reader also closes Conn.
                 r = cmd.ExecuteReader(cmdbhv)
             Catch ex As System.Exception
                 Throw New DORTAZO.Exception.DbException("DB-0001", ex.Message)
@@ -482,14 +465,11 @@ Namespace Database
         Public Function InitCommandBuilder(ByVal da As ST2DataAdapter) As ST2CommandBuilder
 
             Dim cdbCmdBuilder As New ST2CommandBuilder(da)
-            Dim result As ST2CommandBuilder = Nothing
 
             'CommandBuilderオブジェクトの構築
             cdbCmdBuilder.GetUpdateCommand()
 
-            result = cdbCmdBuilder
-
-            Return result
+            Return cdbCmdBuilder
 
         End Function
 

@@ -488,11 +488,7 @@ Namespace Common.App
         ''' <returns>ArrayList</returns>
         ''' <remarks></remarks>
         Public Function GetInstanceFormArray(ByVal strFormTypeID As String) As ArrayList
-            Dim ListForms As ArrayList = Nothing
-
-            ListForms = htFormArray.Item(strFormTypeID)
-
-            Return ListForms
+            Return htFormArray.Item(strFormTypeID)
         End Function
 
         ''' <summary>

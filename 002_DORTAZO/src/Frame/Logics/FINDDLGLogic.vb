@@ -308,7 +308,7 @@ Namespace Frame.Logics
             If oDB.Conn Is Nothing Then
                 Return False
             Else
-                If oDB.Conn.State = 1 Then
+                If oDB.Conn.State = ConnectionState.Open Then
                     Return True
                 Else
                     Return False

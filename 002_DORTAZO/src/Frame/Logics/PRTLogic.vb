@@ -54,11 +54,7 @@ Namespace Frame.Logics
         ''' <returns>DORTAZO.Database.ST2Command</returns>
         ''' <remarks></remarks>
         Protected Function CreateDataCommand(ByVal Sql As String) As DORTAZO.Database.ST2Command
-            Dim Cmd As DORTAZO.Database.ST2Command = Nothing
-
-            Cmd = DB.CreateCommand(Sql)
-
-            Return Cmd
+            Return DB.CreateCommand(Sql)
         End Function
 
         ''' <summary>
@@ -68,11 +64,7 @@ Namespace Frame.Logics
         ''' <returns>DORTAZO.Database.ST2DataAdapter</returns>
         ''' <remarks></remarks>
         Protected Function CreateDataAdapter(ByVal Cmd As DORTAZO.Database.ST2Command) As DORTAZO.Database.ST2DataAdapter
-            Dim Da As DORTAZO.Database.ST2DataAdapter = Nothing
-
-            Da = DB.CreateDataAdapter(Cmd)
-
-            Return Da
+            Return DB.CreateDataAdapter(Cmd)
         End Function
 
         ''' <summary>
