@@ -91,29 +91,29 @@ Namespace Common
 			Try
 				DB.CnOpen()
 
-				Dim sbauthofrom As New StringBuilder
+				Dim sbAuthoritySQL As New StringBuilder
 
-				sbauthofrom.Append(" SELECT " & vbCr)
-				sbauthofrom.Append("     * " & vbCr)
-				sbauthofrom.Append(" FROM " & vbCr)
-				sbauthofrom.Append(" SMNU A" & vbCr)
-				sbauthofrom.Append("     INNER JOIN" & vbCr)
-				sbauthofrom.Append("         (SELECT " & vbCr)
-				sbauthofrom.Append("              ROL_ID_KBN " & vbCr)
-				sbauthofrom.Append("          FROM " & vbCr)
-				sbauthofrom.Append("              MUSR" & vbCr)
-				sbauthofrom.Append("          WHERE ")
+				sbAuthoritySQL.Append(" SELECT " & vbCr)
+				sbAuthoritySQL.Append("     * " & vbCr)
+				sbAuthoritySQL.Append(" FROM " & vbCr)
+				sbAuthoritySQL.Append(" SMNU A" & vbCr)
+				sbAuthoritySQL.Append("     INNER JOIN" & vbCr)
+				sbAuthoritySQL.Append("         (SELECT " & vbCr)
+				sbAuthoritySQL.Append("              ROL_ID_KBN " & vbCr)
+				sbAuthoritySQL.Append("          FROM " & vbCr)
+				sbAuthoritySQL.Append("              MUSR" & vbCr)
+				sbAuthoritySQL.Append("          WHERE ")
 				' Single quotes are doubled here too, as in GetUserAuthorityID.
-				sbauthofrom.Append("              USR_ID_CD = '" & Replace(strUSR_ID_CD, "'", "''") & "'" & vbCr)
-				sbauthofrom.Append("         ) B" & vbCr)
+				sbAuthoritySQL.Append("              USR_ID_CD = '" & Replace(strUSR_ID_CD, "'", "''") & "'" & vbCr)
+				sbAuthoritySQL.Append("         ) B" & vbCr)
 				' The join through the user's role keeps only the SMNU rows for that user's role.
 				' An unknown user or screen gives no rows.
-				sbauthofrom.Append("     ON A.ROL_ID_KBN = B.ROL_ID_KBN" & vbCr)
-				sbauthofrom.Append(" WHERE " & vbCr)
-				sbauthofrom.Append("     PRG_ID_CD = '" & Replace(strFormTypeID, "'", "''") & "'" & vbCr)
-				Debug.WriteLine(sbauthofrom.ToString())
+				sbAuthoritySQL.Append("     ON A.ROL_ID_KBN = B.ROL_ID_KBN" & vbCr)
+				sbAuthoritySQL.Append(" WHERE " & vbCr)
+				sbAuthoritySQL.Append("     PRG_ID_CD = '" & Replace(strFormTypeID, "'", "''") & "'" & vbCr)
+				Debug.WriteLine(sbAuthoritySQL.ToString())
 
-				da = DB.CreateDataAdapter(sbauthofrom.ToString())
+				da = DB.CreateDataAdapter(sbAuthoritySQL.ToString())
 				Dim intCount As Integer = DB.Fill(dt, da)
 
 				' Only the first matching row is used. Nothing is returned when no row matches or
