@@ -81,7 +81,7 @@ Public Class ST2TextBoxNum
         Set(ByVal Value As Decimal)
             mToValue = Value
             ' Also updates the value kept at focus time, so it matches the new Text.
-            _ValuText = mToValue
+            _ValueText = mToValue
             Me.Text = mToValue.ToString
 
         End Set
@@ -295,17 +295,17 @@ Public Class ST2TextBoxNum
     End Sub
 
 
-    Dim _ValuText As Decimal
+    Dim _ValueText As Decimal
 
 
     Private Sub ST2TextBoxNum_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.GotFocus
         If Me.DesignMode Then Return
 
         If Not (IsNumeric(Me.Text)) Or Me.Text Is Nothing Then
-            _ValuText = Decimal.Parse("0")
+            _ValueText = Decimal.Parse("0")
         Else
             ' Records the value at focus, then removes thousands separators for editing.
-            _ValuText = Decimal.Parse(Me.Text)
+            _ValueText = Decimal.Parse(Me.Text)
             Me.Text = Me.Text.Replace(",", "")
         End If
 
